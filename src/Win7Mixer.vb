@@ -66,6 +66,10 @@ Public Class Win7Mixer
 
 	End Function
 
+	Public Sub GetPresentMixerStatus()
+		Throw New NotImplementedException("Start PRISAREN from the PSYCHOACOUSTICS launcher: main window, Trial setup, Options, New Trial, About")
+	End Sub
+
 	Public Sub SavePresentMixerVolume()
 		Dim i As Integer
 
