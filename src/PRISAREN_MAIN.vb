@@ -226,13 +226,13 @@ Public Class PRISAREN_MAIN
             If Strings.Left(IO.Directory.GetCurrentDirectory().ToUpper, 13) = "C:\USERS\CALRELIN" Then
                 TempDirectory = "C:\Users\Zenlenix\Documents\Visual Studio 2010\Projects\Psychoacoustics\PSYCHO\Psycho\bin\Debug"
             Else
-                TempDirectory = "C:\Users\Public\PSYCHOACOUSTICS"
+                TempDirectory = Environment.GetEnvironmentVariable("PUBLIC") & "\PSYCHOACOUSTICS"
             End If
         Else
             If Strings.Right(IO.Directory.GetCurrentDirectory().ToUpper, 13) = "C:\USERS\CALRELIN" Then
                 TempDirectory = "C:\Users\Calrelin\Documents\Visual Studio 2010\Projects\PSYCHOACOUSTICS_LORRATO\Psychoacoustics\PSYCHOACOUSTICS\Psycho\bin\Debug"
             Else
-                TempDirectory = "C:\Users\Public\PSYCHOACOUSTICS"
+                TempDirectory = Environment.GetEnvironmentVariable("PUBLIC") & "\PSYCHOACOUSTICS"
             End If
         End If
 

@@ -22,17 +22,36 @@ Partial Class SWPTCCDraw
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.PlotPictureBox = New System.Windows.Forms.PictureBox
+        CType(Me.PlotPictureBox, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
+        '
+        'PlotPictureBox
+        '
+        Me.PlotPictureBox.BackColor = System.Drawing.Color.White
+        Me.PlotPictureBox.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PlotPictureBox.Location = New System.Drawing.Point(0, 0)
+        Me.PlotPictureBox.Name = "PlotPictureBox"
+        Me.PlotPictureBox.Size = New System.Drawing.Size(800, 600)
+        Me.PlotPictureBox.TabIndex = 0
+        Me.PlotPictureBox.TabStop = False
         '
         'SWPTCCDraw
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.Color.White
         Me.ClientSize = New System.Drawing.Size(800, 600)
+        Me.Controls.Add(Me.PlotPictureBox)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.MaximizeBox = False
         Me.Name = "SWPTCCDraw"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "PRISAREN: PTC"
+        CType(Me.PlotPictureBox, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents PlotPictureBox As System.Windows.Forms.PictureBox
 
 End Class

@@ -45,7 +45,7 @@ Partial Public Class Trial
     Friend WithEvents ValnoroCheckBox As System.Windows.Forms.CheckBox
 
 
-    Public Sub Trial_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Public Sub Trial_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim proc As Process() = Process.GetProcesses
         Dim i As Integer

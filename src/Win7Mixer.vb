@@ -66,8 +66,22 @@ Public Class Win7Mixer
 
 	End Function
 
+	''' <summary>
+	''' Reads each active endpoint's master volume into MixerLines; lists them in a message only when
+	''' ShowMessages is set.
+	''' </summary>
 	Public Sub GetPresentMixerStatus()
-		Throw New NotImplementedException("Start PRISAREN from the PSYCHOACOUSTICS launcher: main window, Trial setup, Options, New Trial, About")
+		Dim DevEnum As New MMDeviceEnumerator
+		Dim devices As MMDeviceCollection = DevEnum.EnumerateAudioEndPoints(EDataFlow.eAll, EDeviceState.DEVICE_STATEMASK_ALL)
+		Dim s As String = ""
+		Dim i As Integer
+
+		GetActiveCurrentMixerLinesWin7()
+		For i = 0 To MixerLines.Length - 1
+			MixerLines(i).LineMasterVolume = devices(MixerLines(i).LineIndex).AudioEndpointVolume.MasterVolumeLevel
+			s = s & MixerLines(i).LineName & "    " & CStr(MixerLines(i).LineMasterVolume) & vbCrLf
+		Next i
+		If ShowMessages Then MsgBox(s)
 	End Sub
 
 	Public Sub SavePresentMixerVolume()

@@ -1,7 +1,8 @@
 ' Stand-in for the PSYCHOACOUSTICS suite's host program Psychoacoustics_Main: it writes the
 ' suite's shared files and the experiment type, then runs PRISAREN under mono and waits for it,
 ' staying alive as the process "Psychoacoustics_Main" meanwhile.
-' Usage: mono Psychoacoustics_Main.exe TYPE [ARGS...]   (TYPE 1 PRISAREN, 2 LPN, 3 TEN, 4 ERB)
+' Usage: Psychoacoustics_Main Psychoacoustics_Main.exe TYPE [ARGS...]   (TYPE 1 PRISAREN, 2 LPN, 3 TEN, 4 ERB)
+' where Psychoacoustics_Main is the copy of the mono runtime that the build puts beside the exe.
 Imports System.Collections.Generic
 Imports System.Diagnostics
 Imports System.IO
