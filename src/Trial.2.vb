@@ -167,11 +167,11 @@ Partial Public Class Trial
                 End If
 
                 PRISAREN_MAIN.ContralateralOptionsPrestent = True
-                Me.ValnoroCheckBox.Visible = True
+                Me.WicherCheckBox.Visible = True
                 If PRISAREN_MAIN.ContralateralOptionsPrestent Then
-                    Me.ValnoroCheckBox.Visible = True
+                    Me.WicherCheckBox.Visible = True
                 Else
-                    Me.ValnoroCheckBox.Visible = False
+                    Me.WicherCheckBox.Visible = False
                 End If
 
 
@@ -250,7 +250,7 @@ Partial Public Class Trial
 
                     If Ell.ToUpper = "AW" Then
                         PRISAREN_MAIN.ContralateralOptionsPrestent = True
-                        Me.ValnoroCheckBox.Visible = True
+                        Me.WicherCheckBox.Visible = True
                     End If
                 Next
 

@@ -187,11 +187,15 @@ Partial Public Class Trial
             End If
             InputDataFormated(22) = "End of Input file"
             Dim FileName As String = My.Forms.PRISAREN_MAIN.Subject + ".in"
-            Dim dirInfo As System.Security.AccessControl.DirectorySecurity = GetAccessControl(IO.Directory.GetCurrentDirectory)
-
-
-            Dim ownerAccount As System.Security.Principal.IdentityReference = dirInfo.GetOwner(GetType(System.Security.Principal.NTAccount))
-            If ownerAccount.Value = My.User.Name Then
+            ' Where the owner cannot be read (Mono has no access control lists), the save goes on
+            ' and the file system's permissions decide.
+            Dim ownerAccount As System.Security.Principal.IdentityReference = Nothing
+            Try
+                Dim dirInfo As System.Security.AccessControl.DirectorySecurity = GetAccessControl(IO.Directory.GetCurrentDirectory)
+                ownerAccount = dirInfo.GetOwner(GetType(System.Security.Principal.NTAccount))
+            Catch ex As PlatformNotSupportedException
+            End Try
+            If ownerAccount Is Nothing OrElse ownerAccount.Value = My.User.Name Then
                 File.WriteAllLines(FileName, InputDataFormated)
                 SaveConfirmationLabel.Text = "saved in ..\in_data\" + My.Forms.PRISAREN_MAIN.Subject + " directory"
                 SaveConfirmationLabel.Visible = True

@@ -379,4 +379,8 @@ Partial Public Class Trial
     Private Sub HelpGroupBox_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpGroupBox.Enter
 
     End Sub
+
+    Public Function AWInputDataValidation() As Boolean
+        Throw New NotImplementedException("Contralateral additional signals")
+    End Function
 End Class

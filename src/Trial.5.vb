@@ -1,10 +1,6 @@
 Partial Public Class Trial
     Inherits System.Windows.Forms.Form
 
-    Public Function AWInputDataValidation() As Boolean
-        Throw New NotImplementedException("Contralateral additional signals")
-    End Function
-
     Public Sub sprawdzenie()
         Throw New NotImplementedException("Measurement: Start, Preview and the response box")
     End Sub

@@ -1,0 +1,59 @@
+''' <summary>
+''' The first commit's code that the measurement rests on: the transform behind every noise, the wave
+''' file writer and where the tone sits in its burst.
+''' </summary>
+Public Class GenerationTests
+
+    <Fact>
+    Public Sub FftMatchesTransformWorkedByHand()
+        ' x = 1, 2, 3, 4 as 1-based (real, imaginary) pairs. Worked by hand, X(k) = sum x(j) e^(isign 2 pi i jk / 4):
+        ' isign = 1 gives 10, -2 - 2i, -2, -2 + 2i; isign = -1 the conjugates 10, -2 + 2i, -2, -2 - 2i.
+        Dim Noise As New PRISAREN.NoiseGeneration()
+        Dim Forward = Noise.fft({0, 1, 0, 2, 0, 3, 0, 4, 0}, 4, 1)
+        Assert.Equal({0.0, 10, 0, -2, -2, -2, 0, -2, 2}, Forward.Select(Function(v) Math.Round(v, 9)).ToArray())
+        Dim Backward = Noise.fft({0, 1, 0, 2, 0, 3, 0, 4, 0}, 4, -1)
+        Assert.Equal({0.0, 10, 0, -2, 2, -2, 0, -2, -2}, Backward.Select(Function(v) Math.Round(v, 9)).ToArray())
+    End Sub
+
+    <Theory>
+    <InlineData("L", 0)>
+    <InlineData("R", 1)>
+    Public Sub WaveFileHeaderAndEarChannel(ByVal Ear As String, ByVal Channel As Integer)
+        NewWorkFolder()
+        PRISAREN.PRISAREN_MAIN.Ear = Ear
+        Dim Noise As New PRISAREN.NoiseGeneration()
+        Noise.SaveSignalToWaveFile({0.5, -0.25, 1}, {0, 0, 0}, "x.wav", 48000)
+        Using Reader As New BinaryReader(File.OpenRead("x.wav"))
+            Assert.Equal("RIFF", New String(Reader.ReadChars(4)))
+            Assert.Equal(2 * 4 + 36, Reader.ReadInt32())
+            Assert.Equal("WAVEfmt ", New String(Reader.ReadChars(8)))
+            Assert.Equal({16, 131073}, {Reader.ReadInt32(), Reader.ReadInt32()})
+            Assert.Equal({48000, 192000}, {Reader.ReadInt32(), Reader.ReadInt32()})
+            Assert.Equal({4S, 16S}, {Reader.ReadInt16(), Reader.ReadInt16()})
+            Assert.Equal("data", New String(Reader.ReadChars(4)))
+            Assert.Equal(8, Reader.ReadInt32())
+            Dim Frames(3) As Short
+            For i = 0 To 3
+                Frames(i) = Reader.ReadInt16()
+            Next
+            ' Two frames (the last sample is not written); the signal is in the ear's channel only.
+            Assert.Equal({16384S, -8192S}, {Frames(Channel), Frames(2 + Channel)})
+            Assert.Equal({0S, 0S}, {Frames(1 - Channel), Frames(3 - Channel)})
+            Assert.Equal(Reader.BaseStream.Length, Reader.BaseStream.Position)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ToneSitsHalfTheGapIntoItsBurst()
+        Main.SamplingRate = 48000 : Main.SignalDuration = 0.1 : Main.isi = 0.2 : Main.SignalFrequency = 1000
+        Dim Signal = New PRISAREN.SignalGeneration().CalculateSignal()
+        Assert.Equal(14401, Signal.Length)
+        ' The tone fills samples 4801 to 9600: silence before and after, full level once past the ramp
+        ' (sample 2412 of the tone is a sine peak of 1000 Hz at 48 kHz).
+        Assert.True(Signal.Take(4801).All(Function(v) v = 0))
+        Assert.True(Signal.Skip(9601).All(Function(v) v = 0))
+        Assert.Equal(0.99, Signal(4800 + 2412), 9)
+        Assert.True(Math.Abs(Signal(4801)) < 0.001)
+    End Sub
+
+End Class
