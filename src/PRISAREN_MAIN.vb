@@ -451,6 +451,8 @@ Public Class PRISAREN_MAIN
     Private Sub NewTrialToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewTrialToolStripMenuItem.Click
         If TrialSetupPresent = False Then
             SWPTCCDraw.Hide()
+            ' Trial_Load finds the PRISAREN folder and Exp_type.txt from the folder PRISAREN started in.
+            Directory.SetCurrentDirectory(Directory.GetParent(ApplicationRootDirectory).FullName)
             Dim newtrial As New Trial
             Trial.Show()
             LowPassNoisePresent = False

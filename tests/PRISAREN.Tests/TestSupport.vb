@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 
 ' The tests share PRISAREN's default form instances and the process's current folder: run them one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -78,5 +77,23 @@ Public Module TestSupport
     Public Sub SetCommandLine(ByVal ParamArray args() As String)
         GetType(Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(PRISAREN.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)(args))
     End Sub
+
+    ''' <summary>
+    ''' Starts PRISAREN as the launcher does, in a new working folder (NewWorkFolder) with the given
+    ''' arguments and experiment type: new main and Trial windows, the main window shown (its Load shows
+    ''' Trial). Trial.calrelin, PRISAREN's own flag, stands for the suite's running process. Returns the
+    ''' working folder.
+    ''' </summary>
+    Public Function StartPRISAREN(ByVal ExperimentType As Integer, ByVal ParamArray args() As String) As String
+        PRISAREN.My.MyProject.Forms.Trial = Nothing
+        PRISAREN.My.MyProject.Forms.PRISAREN_MAIN = Nothing
+        Dim Folder As String = NewWorkFolder()
+        File.WriteAllText(Path.Combine(Folder, "PRISAREN", "Exp_type.txt"), CStr(ExperimentType))
+        SetCommandLine(args)
+        PRISAREN.Trial.calrelin = True
+        Main.Show()
+        Application.DoEvents()
+        Return Folder
+    End Function
 
 End Module
