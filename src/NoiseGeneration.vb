@@ -625,13 +625,13 @@ Public Class NoiseGeneration
 
     Public Function CreateNoiseInfoFile(ByVal LFrequency As Double, ByVal HFrequency As Double, ByVal NoiseDuration As Double, ByVal Bandwidth As Double, ByVal CentreFDirection As Boolean, ByVal Destination As String) As Boolean
 
-        ' The .inf name uses Upw or Dow, where the matching .wav name uses FOR or REV, so the two
-        ' file names differ in that field.
+        ' The .inf name uses FOR or REV, as the matching .wav name does, so the loader finds it
+        ' beside the .wav.
         Dim FDirectionName As String, FDirectionName1 As String
         If CentreFDirection = True Then
-            FDirectionName = "Upw" : FDirectionName1 = "Upward"
+            FDirectionName = "FOR" : FDirectionName1 = "Upward"
         Else
-            FDirectionName = "Dow" : FDirectionName1 = "Downward"
+            FDirectionName = "REV" : FDirectionName1 = "Downward"
         End If
         Dim NoiseName As String
         If PRISAREN_MAIN.ERBAsBandwidth = True Then

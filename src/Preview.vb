@@ -49,11 +49,11 @@ Public Class Preview
         ' The signal name does not depend on the masker position, so all three handlers share one
         ' cached sine file.
         System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory)
-        If (Not System.IO.Directory.Exists("signals")) Then
-            System.IO.Directory.CreateDirectory("signals")
+        If (Not System.IO.Directory.Exists("Signals")) Then
+            System.IO.Directory.CreateDirectory("Signals")
         End If
-        ' MakeSignal takes no path, and the working directory is signals while it runs.
-        System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\signals")
+        ' MakeSignal takes no path, and the working directory is Signals while it runs.
+        System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\Signals")
         PRISAREN_MAIN.SignalFileNamePreview = (System.IO.Directory.GetCurrentDirectory() & "\" & PRISAREN_MAIN.SignalFileNamePreview)
 
         If Not System.IO.File.Exists(PRISAREN_MAIN.SignalFileNamePreview) Then
@@ -72,7 +72,7 @@ Public Class Preview
         If PRISAREN_MAIN.AdditionalSignalsPresent = True Then
             AddSigs.AdditionalSignalGeneration()
         End If
-        ' Returns to the root directory so the process is not left in signals after generation.
+        ' Returns to the root directory so the process is not left in Signals after generation.
         System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory)
         ResponseDialogBox = New ResponseBox()
         ' NF and SF are assigned before Show, so the dialog has both file paths when it opens.
@@ -93,7 +93,7 @@ Public Class Preview
         Else
             Direction = "REV"
         End If
-        PRISAREN_MAIN.NoiseFileNamePreview = "SwNoise_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_Band=" & Convert.ToString(PRISAREN_MAIN.Bandwidth) & "_Hz_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz_Dur=" & Convert.ToString(PrevievDuration) & "s_" & Direction & "_Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.Wav"
+        PRISAREN_MAIN.NoiseFileNamePreview = "SwNoise_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_Band=" & Convert.ToString(PRISAREN_MAIN.Bandwidth) & "_Hz_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz_Dur=" & Convert.ToString(PrevievDuration) & "s_" & Direction & "_Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.wav"
 
         If Not (System.IO.Directory.Exists(PRISAREN_MAIN.ApplicationRootDirectory & "\PrevNoise")) Then
             System.IO.Directory.CreateDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\PrevNoise")
@@ -108,12 +108,12 @@ Public Class Preview
 
 
         'signal generation
-        PRISAREN_MAIN.SignalFileNamePreview = "SineWave_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_Dur=" & Convert.ToString(PRISAREN_MAIN.SignalDuration) & "_s_ISI=" & Convert.ToString(PRISAREN_MAIN.isi) & "_s_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz__Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.Wav"
+        PRISAREN_MAIN.SignalFileNamePreview = "SineWave_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_Dur=" & Convert.ToString(PRISAREN_MAIN.SignalDuration) & "_s_ISI=" & Convert.ToString(PRISAREN_MAIN.isi) & "_s_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz__Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.wav"
         System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory)
-        If (Not System.IO.Directory.Exists("signals")) Then
-            System.IO.Directory.CreateDirectory("signals")
+        If (Not System.IO.Directory.Exists("Signals")) Then
+            System.IO.Directory.CreateDirectory("Signals")
         End If
-        System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\signals")
+        System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\Signals")
         PRISAREN_MAIN.SignalFileNamePreview = (System.IO.Directory.GetCurrentDirectory() & "\" & PRISAREN_MAIN.SignalFileNamePreview)
 
         If Not System.IO.File.Exists(PRISAREN_MAIN.SignalFileNamePreview) Then
@@ -162,12 +162,12 @@ Public Class Preview
         End If
 
         'signal generation
-        PRISAREN_MAIN.SignalFileNamePreview = "SineWave_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_Dur=" & Convert.ToString(PRISAREN_MAIN.SignalDuration) & "_s_ISI=" & Convert.ToString(PRISAREN_MAIN.isi) & "_s_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz__Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.Wav"
+        PRISAREN_MAIN.SignalFileNamePreview = "SineWave_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_Dur=" & Convert.ToString(PRISAREN_MAIN.SignalDuration) & "_s_ISI=" & Convert.ToString(PRISAREN_MAIN.isi) & "_s_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz__Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.wav"
         System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory)
-        If (Not System.IO.Directory.Exists("signals")) Then
-            System.IO.Directory.CreateDirectory("signals")
+        If (Not System.IO.Directory.Exists("Signals")) Then
+            System.IO.Directory.CreateDirectory("Signals")
         End If
-        System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\signals")
+        System.IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\Signals")
         PRISAREN_MAIN.SignalFileNamePreview = (System.IO.Directory.GetCurrentDirectory() & "\" & PRISAREN_MAIN.SignalFileNamePreview)
         If Not System.IO.File.Exists(PRISAREN_MAIN.SignalFileNamePreview) Then
             MakeSineWave = New SignalGeneration()

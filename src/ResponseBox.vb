@@ -518,6 +518,8 @@ Public Class ResponseBox
                 If PRISAREN_MAIN.TENSPLNoisePresent Then TENSPLNoiseBuffer.Stop()
                 If PRISAREN_MAIN.AdditionalSignalsPresent Then AddSigsBuffer.Stop()
 
+                ' As after Stop, the next run is a normal measurement.
+                PRISAREN_MAIN.PreviewMode = False
                 Me.Hide()
                 Trial.Show()
                 PRISAREN_MAIN.ReadOutFileToolStripMenuItem.Enabled = True

@@ -313,7 +313,7 @@ Partial Public Class Trial
         Dim SignalFileName As String
 
         LoadSignal.Filter = "Files|*.wav"
-        LoadSignal.InitialDirectory = PRISAREN_MAIN.ApplicationRootDirectory + "\signals"
+        LoadSignal.InitialDirectory = PRISAREN_MAIN.ApplicationRootDirectory + "\Signals"
         LoadSignal.Title = "Loading existing signal form wav file"
 
         If (LoadSignal.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
@@ -436,9 +436,10 @@ Partial Public Class Trial
             End If
             NoiseDurationTextBox.Text = InfFile.Substring(Index(36) + 1, Index(37) - Index(36))
 
-            ' Only F or R selects a direction. Any other letter leaves the combo box as it was.
-            If InfFile.Substring(Index(42) + 1, 1) = "F" Then SweepDirectionComboBox.Text = SweepDirectionComboBox.Items(0)
-            If InfFile.Substring(Index(42) + 1, 1) = "R" Then SweepDirectionComboBox.Text = SweepDirectionComboBox.Items(1)
+            ' The info file gives the direction as Upward or Downward; only U or D selects one. Any
+            ' other letter leaves the combo box as it was.
+            If InfFile.Substring(Index(42) + 1, 1) = "U" Then SweepDirectionComboBox.Text = SweepDirectionComboBox.Items(0)
+            If InfFile.Substring(Index(42) + 1, 1) = "D" Then SweepDirectionComboBox.Text = SweepDirectionComboBox.Items(1)
 
             NoiseNameLabel.Text = NoiseFilename
 

@@ -228,10 +228,7 @@ Partial Public Class Trial
 
         If Not Directory.Exists("Input_data") Then Directory.CreateDirectory("Input_data")
         Directory.SetCurrentDirectory("Input_data")
-        Dim chunkRead As String
-        Dim NoOfChunk As Integer, chunk As String
         Dim LoadDialog As New OpenFileDialog
-        Dim InputDataFormated(25) As String
 
 
         ''''' LOADING/ READING / RESTORING INPUT DATA from .in DATA file ''''''''''''
@@ -242,136 +239,145 @@ Partial Public Class Trial
         If PRISAREN_MAIN.PRISAREN_TYPE_EXPERIMENT_TYPE = 3 Then LoadDialog.InitialDirectory = My.Forms.PRISAREN_MAIN.ApplicationRootDirectory + "\Input_data\PRISAREN_TEN"
         If PRISAREN_MAIN.PRISAREN_TYPE_EXPERIMENT_TYPE = 4 Then LoadDialog.InitialDirectory = My.Forms.PRISAREN_MAIN.ApplicationRootDirectory + "\Input_data\PRISAREN_ERB"
         LoadDialog.Title = "Loading input data form .in file"
-        If LoadDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
-            chunkRead = My.Computer.FileSystem.ReadAllText(LoadDialog.FileName)
-            chunk = ""
-            NoOfChunk = 1
-            ' Scanning starts at index 1, so the header loses its first character but still
-            ' becomes chunk 1. Any character below 32 ends a chunk, and empty chunks are skipped,
-            ' so CRLF counts as one break. Text after the last control character is never stored.
-            For z As Integer = 1 To chunkRead.Length - 1
-                If Convert.ToInt16(chunkRead.Chars(z)) >= 32 Then
-                    chunk = chunk & chunkRead.Chars(z)
-
-                ElseIf chunk <> "" Then
-                    InputDataFormated(NoOfChunk) = chunk
-                    NoOfChunk += 1
-                    chunk = ""
-                End If
-            Next
-            My.Forms.PRISAREN_MAIN.Subject = InputDataFormated(6)
-            PRISAREN_MAIN.Ear = InputDataFormated(7)
-            My.Forms.PRISAREN_MAIN.SignalFrequency = CDbl(InputDataFormated(8))
-            My.Forms.PRISAREN_MAIN.SignalDuration = CDbl(InputDataFormated(9))
-            My.Forms.PRISAREN_MAIN.isi = CDbl(InputDataFormated(10))
-            PRISAREN_MAIN.SignalLevel = CDbl(InputDataFormated(11))
-
-            My.Forms.PRISAREN_MAIN.LFrequency = CDbl(InputDataFormated(12))
-            My.Forms.PRISAREN_MAIN.HFrequency = CDbl(InputDataFormated(13))
-            My.Forms.PRISAREN_MAIN.NoiseDuration = CDbl(InputDataFormated(14))
-            ' A bandwidth of "ERB" turns on ERB mode and leaves Bandwidth unchanged.
-            If InputDataFormated(15) = "ERB" Then
-                PRISAREN_MAIN.ERBAsBandwidth = True
-            Else
-                PRISAREN_MAIN.ERBAsBandwidth = False
-                My.Forms.PRISAREN_MAIN.Bandwidth = CDbl(InputDataFormated(15))
-            End If
-            If InputDataFormated(16) = "Upward" Then My.Forms.PRISAREN_MAIN.CentreFDirection = True
-            If InputDataFormated(16) = "Downward" Then My.Forms.PRISAREN_MAIN.CentreFDirection = False
-            My.Forms.PRISAREN_MAIN.NoiseRate = CDbl(InputDataFormated(17))
-            My.Forms.PRISAREN_MAIN.InitialNoiseLevel = CDbl(InputDataFormated(18))
-            ' The first word of the section header chooses the noise type: "Low Pass Noise
-            ' Parameters Section" gives "Low", and "TEN" selects TEN noise.
-            Dim chunkNoise As String = InputDataFormated(19)
-            Dim separ() As Char = {Chr(32)}
-            Dim wytnij() As String = chunkNoise.Split(separ)
-            ' CBool throws on text that is neither a Boolean nor a number, and this handler does
-            ' not catch it.
-            My.Forms.PRISAREN_MAIN.LowPassNoisePresent = CBool(InputDataFormated(20))
-            If InputDataFormated(20) = "True" Then
-                If wytnij(0) = "LOW" Or wytnij(0) = "Low" Then
-
-                    My.Forms.PRISAREN_MAIN.LowPassNoisePresent = True
-                    My.Forms.PRISAREN_MAIN.TENSPLNoisePresent = False
-                    LowPassNoisePresentCheckBox.Checked = True
-                    TENSPLNoiseCheckBox.Checked = False
-                    LowPassNoisePresentCheckBox.Visible = True
-                    TENSPLNoiseCheckBox.Visible = False
-
-                    GroupBox2.Visible = True
-                    TENSPLNoiseParametersGroupBox.Visible = False
-
-                    My.Forms.PRISAREN_MAIN.LBNCutOffFrequency = CDbl(InputDataFormated(21))
-                    LBNCutOffFrequencyTextBox.Text = InputDataFormated(21)
-
-                    My.Forms.PRISAREN_MAIN.LBNTotalLevel = CDbl(InputDataFormated(22))
-                    LBNTotalLevelTextBox.Text = InputDataFormated(22)
-
-                End If
-                If wytnij(0) = "TEN" Then
-
-                    My.Forms.PRISAREN_MAIN.TENSPLNoisePresent = True
-                    My.Forms.PRISAREN_MAIN.LowPassNoisePresent = False
-
-                    TENSPLNoiseCheckBox.Checked = True
-
-
-                    LowPassNoisePresentCheckBox.Checked = False
-                    TENSPLNoiseCheckBox.Visible = True
-                    LowPassNoisePresentCheckBox.Visible = False
-
-                    GroupBox2.Visible = False
-                    TENSPLNoiseParametersGroupBox.Visible = True
-                    ' For TEN noise, chunk 21 holds the TEN level instead of the cut-off
-                    ' frequency.
-                    PRISAREN_MAIN.TENSPLLevel = CDbl(InputDataFormated(21))
-                    TENLevelTextBox.Text = InputDataFormated(21)
-                    Dim ERBperc As String = InputDataFormated(22)
-                End If
-            End If
-            ' Without extra noise the placeholder cut-off and level are stored but the low-pass
-            ' text boxes keep their old text, and validation reads the text boxes.
-            If InputDataFormated(20) = "False" Then
-
-                My.Forms.PRISAREN_MAIN.LowPassNoisePresent = False
-                My.Forms.PRISAREN_MAIN.TENSPLNoisePresent = False
-
-                LowPassNoisePresentCheckBox.Checked = False
-                TENSPLNoiseCheckBox.Checked = False
-
-
-                TENSPLNoiseCheckBox.Visible = False
-                LowPassNoisePresentCheckBox.Visible = False
-                TENSPLNoiseParametersGroupBox.Visible = False
-                GroupBox2.Visible = False
-                My.Forms.PRISAREN_MAIN.LBNCutOffFrequency = CDbl(InputDataFormated(21))
-                My.Forms.PRISAREN_MAIN.LBNTotalLevel = CDbl(InputDataFormated(22))
-            End If
-            '''' writing read input data to appropriate form fields:
-            SubjectTextBox.Text = My.Forms.PRISAREN_MAIN.Subject
-            EarTextBox.Text = PRISAREN_MAIN.Ear
-            SignalFrequencyTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.SignalFrequency)
-            SignalDurationTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.SignalDuration)
-            ISITextBox.Text = CStr(My.Forms.PRISAREN_MAIN.isi)
-            SignalLevelTextBox.Text = CStr(PRISAREN_MAIN.SignalLevel)
-            LowestMaskerFrequencyTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.LFrequency)
-            HighestMaskerFrequencyTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.HFrequency)
-            NoiseDurationTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.NoiseDuration)
-            If PRISAREN_MAIN.ERBAsBandwidth = True Then
-                BandwidthTextBox.Text = "ERB"
-            Else : BandwidthTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.Bandwidth)
-            End If
-            ' Any other direction text leaves both the combo box and CentreFDirection unchanged.
-            If InputDataFormated(16) = "Upward" Then SweepDirectionComboBox.Text = "Upward" : My.Forms.PRISAREN_MAIN.CentreFDirection = True
-            If InputDataFormated(16) = "Downward" Then SweepDirectionComboBox.Text = "Downward" : My.Forms.PRISAREN_MAIN.CentreFDirection = False
-            NoiseRateTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.NoiseRate)
-            InitialNoiseLevelTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.InitialNoiseLevel)
-
-            ' Only reached after OK. Cancelling leaves the working directory at Input_data.
-            Directory.SetCurrentDirectory(My.Forms.PRISAREN_MAIN.ApplicationRootDirectory)
-        End If
+        ' Cancelling leaves the working directory at Input_data.
+        If LoadDialog.ShowDialog = Windows.Forms.DialogResult.OK Then LoadInputData(LoadDialog.FileName)
         ''''' End of input data Loading / reading / restoring     ''''''''''''
 
+    End Sub
+
+    ''' <summary>
+    ''' The reading of the .in file chosen in LoadInDataButton_Click.
+    ''' </summary>
+    Friend Sub LoadInputData(ByVal FileName As String)
+        Dim chunkRead As String
+        Dim NoOfChunk As Integer, chunk As String
+        Dim InputDataFormated(25) As String
+
+        chunkRead = My.Computer.FileSystem.ReadAllText(FileName)
+        chunk = ""
+        NoOfChunk = 1
+        ' Scanning starts at index 1, so the header loses its first character but still
+        ' becomes chunk 1. Any character below 32 ends a chunk, and empty chunks are skipped,
+        ' so CRLF counts as one break. Text after the last control character is never stored.
+        For z As Integer = 1 To chunkRead.Length - 1
+            If Convert.ToInt16(chunkRead.Chars(z)) >= 32 Then
+                chunk = chunk & chunkRead.Chars(z)
+
+            ElseIf chunk <> "" Then
+                InputDataFormated(NoOfChunk) = chunk
+                NoOfChunk += 1
+                chunk = ""
+            End If
+        Next
+        My.Forms.PRISAREN_MAIN.Subject = InputDataFormated(6)
+        PRISAREN_MAIN.Ear = InputDataFormated(7)
+        My.Forms.PRISAREN_MAIN.SignalFrequency = CDbl(InputDataFormated(8))
+        My.Forms.PRISAREN_MAIN.SignalDuration = CDbl(InputDataFormated(9))
+        My.Forms.PRISAREN_MAIN.isi = CDbl(InputDataFormated(10))
+        PRISAREN_MAIN.SignalLevel = CDbl(InputDataFormated(11))
+
+        My.Forms.PRISAREN_MAIN.LFrequency = CDbl(InputDataFormated(12))
+        My.Forms.PRISAREN_MAIN.HFrequency = CDbl(InputDataFormated(13))
+        My.Forms.PRISAREN_MAIN.NoiseDuration = CDbl(InputDataFormated(14))
+        ' A bandwidth of "ERB" turns on ERB mode and leaves Bandwidth unchanged.
+        If InputDataFormated(15) = "ERB" Then
+            PRISAREN_MAIN.ERBAsBandwidth = True
+        Else
+            PRISAREN_MAIN.ERBAsBandwidth = False
+            My.Forms.PRISAREN_MAIN.Bandwidth = CDbl(InputDataFormated(15))
+        End If
+        If InputDataFormated(16) = "Upward" Then My.Forms.PRISAREN_MAIN.CentreFDirection = True
+        If InputDataFormated(16) = "Downward" Then My.Forms.PRISAREN_MAIN.CentreFDirection = False
+        My.Forms.PRISAREN_MAIN.NoiseRate = CDbl(InputDataFormated(17))
+        My.Forms.PRISAREN_MAIN.InitialNoiseLevel = CDbl(InputDataFormated(18))
+        ' The first word of the section header chooses the noise type: "Low Pass Noise
+        ' Parameters Section" gives "Low", and "TEN" selects TEN noise.
+        Dim chunkNoise As String = InputDataFormated(19)
+        Dim separ() As Char = {Chr(32)}
+        Dim wytnij() As String = chunkNoise.Split(separ)
+        ' CBool throws on text that is neither a Boolean nor a number, and this handler does
+        ' not catch it.
+        My.Forms.PRISAREN_MAIN.LowPassNoisePresent = CBool(InputDataFormated(20))
+        If InputDataFormated(20) = "True" Then
+            If wytnij(0) = "LOW" Or wytnij(0) = "Low" Then
+
+                My.Forms.PRISAREN_MAIN.LowPassNoisePresent = True
+                My.Forms.PRISAREN_MAIN.TENSPLNoisePresent = False
+                LowPassNoisePresentCheckBox.Checked = True
+                TENSPLNoiseCheckBox.Checked = False
+                LowPassNoisePresentCheckBox.Visible = True
+                TENSPLNoiseCheckBox.Visible = False
+
+                GroupBox2.Visible = True
+                TENSPLNoiseParametersGroupBox.Visible = False
+
+                My.Forms.PRISAREN_MAIN.LBNCutOffFrequency = CDbl(InputDataFormated(21))
+                LBNCutOffFrequencyTextBox.Text = InputDataFormated(21)
+
+                My.Forms.PRISAREN_MAIN.LBNTotalLevel = CDbl(InputDataFormated(22))
+                LBNTotalLevelTextBox.Text = InputDataFormated(22)
+
+            End If
+            If wytnij(0) = "TEN" Then
+
+                My.Forms.PRISAREN_MAIN.TENSPLNoisePresent = True
+                My.Forms.PRISAREN_MAIN.LowPassNoisePresent = False
+
+                TENSPLNoiseCheckBox.Checked = True
+
+
+                LowPassNoisePresentCheckBox.Checked = False
+                TENSPLNoiseCheckBox.Visible = True
+                LowPassNoisePresentCheckBox.Visible = False
+
+                GroupBox2.Visible = False
+                TENSPLNoiseParametersGroupBox.Visible = True
+                ' For TEN noise, chunk 21 holds the TEN level instead of the cut-off
+                ' frequency.
+                PRISAREN_MAIN.TENSPLLevel = CDbl(InputDataFormated(21))
+                TENLevelTextBox.Text = InputDataFormated(21)
+                Dim ERBperc As String = InputDataFormated(22)
+            End If
+        End If
+        ' Without extra noise the placeholder cut-off and level are stored but the low-pass
+        ' text boxes keep their old text, and validation reads the text boxes.
+        If InputDataFormated(20) = "False" Then
+
+            My.Forms.PRISAREN_MAIN.LowPassNoisePresent = False
+            My.Forms.PRISAREN_MAIN.TENSPLNoisePresent = False
+
+            LowPassNoisePresentCheckBox.Checked = False
+            TENSPLNoiseCheckBox.Checked = False
+
+
+            TENSPLNoiseCheckBox.Visible = False
+            LowPassNoisePresentCheckBox.Visible = False
+            TENSPLNoiseParametersGroupBox.Visible = False
+            GroupBox2.Visible = False
+            My.Forms.PRISAREN_MAIN.LBNCutOffFrequency = CDbl(InputDataFormated(21))
+            My.Forms.PRISAREN_MAIN.LBNTotalLevel = CDbl(InputDataFormated(22))
+        End If
+        '''' writing read input data to appropriate form fields:
+        SubjectTextBox.Text = My.Forms.PRISAREN_MAIN.Subject
+        EarTextBox.Text = PRISAREN_MAIN.Ear
+        SignalFrequencyTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.SignalFrequency)
+        SignalDurationTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.SignalDuration)
+        ISITextBox.Text = CStr(My.Forms.PRISAREN_MAIN.isi)
+        SignalLevelTextBox.Text = CStr(PRISAREN_MAIN.SignalLevel)
+        LowestMaskerFrequencyTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.LFrequency)
+        HighestMaskerFrequencyTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.HFrequency)
+        NoiseDurationTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.NoiseDuration)
+        If PRISAREN_MAIN.ERBAsBandwidth = True Then
+            BandwidthTextBox.Text = "ERB"
+        Else : BandwidthTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.Bandwidth)
+        End If
+        ' Any other direction text leaves both the combo box and CentreFDirection unchanged.
+        If InputDataFormated(16) = "Upward" Then SweepDirectionComboBox.Text = "Upward" : My.Forms.PRISAREN_MAIN.CentreFDirection = True
+        If InputDataFormated(16) = "Downward" Then SweepDirectionComboBox.Text = "Downward" : My.Forms.PRISAREN_MAIN.CentreFDirection = False
+        NoiseRateTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.NoiseRate)
+        InitialNoiseLevelTextBox.Text = CStr(My.Forms.PRISAREN_MAIN.InitialNoiseLevel)
+
+        Directory.SetCurrentDirectory(My.Forms.PRISAREN_MAIN.ApplicationRootDirectory)
     End Sub
 
     Private Sub StartButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartButton.Click
@@ -384,6 +390,84 @@ Partial Public Class Trial
         Else : sprawdzenie()
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' The hint of each control that shows one in HelpLabel, followed, for a text box, by the limits
+    ''' that InputDataValidation puts on it: {hint, lowest, highest}. A lowest of 0 with no highest
+    ''' means any number but 0; no limits means the text is not checked on leaving (Subject and Ear
+    ''' have their own TextChanged checks, and ERB in the bandwidth box is not a number).
+    ''' </summary>
+    Private Function HintAndLimits(ByVal HintedControl As Object) As Object()
+        Dim Rows As New Dictionary(Of Object, Object()) From {
+            {SubjectTextBox, {"Enter the name of the subject. It is used in" + vbNewLine + "the names of the saved files.", Nothing, Nothing}},
+            {EarTextBox, {"Enter the test ear: L (left) or R (right).", Nothing, Nothing}},
+            {SignalFrequencyTextBox, {"Enter the frequency of the signal in Hz", 0, Nothing}},
+            {SignalDurationTextBox, {"Enter the duration of the signal in s", 0, Nothing}},
+            {ISITextBox, {"Enter the gap between the signal pulses (ISI) in s", 0, Nothing}},
+            {SignalLevelTextBox, {"Enter the level of the signal in dB SPL", PRISAREN_MAIN.MinLevelForSine, PRISAREN_MAIN.MaxlevelForSine}},
+            {LowestMaskerFrequencyTextBox, {"Enter the lowest centre frequency of the masker in Hz", 0, Nothing}},
+            {HighestMaskerFrequencyTextBox, {"Enter the highest centre frequency of the masker in Hz", 0, Nothing}},
+            {NoiseDurationTextBox, {"Enter the duration of the noise (the sweep) in s", 0, Nothing}},
+            {BandwidthTextBox, If(PRISAREN_MAIN.ERBAsBandwidth, {"The bandwidth of the masker is one ERBN" + vbNewLine + "at each centre frequency.", Nothing, Nothing}, {"Enter the bandwidth of the masker in Hz", 0, Nothing})},
+            {NoiseRateTextBox, {"Enter the rate of noise level change in dB/s", 0, Nothing}},
+            {InitialNoiseLevelTextBox, {"Enter the initial level of the noise in dB SPL", Double.NegativeInfinity, Double.PositiveInfinity}},
+            {LBNCutOffFrequencyTextBox, {"Enter the cut-off frequency of the low-pass noise in Hz", 0, Nothing}},
+            {LBNTotalLevelTextBox, {"Enter the total level of the low-pass noise in dB SPL", PRISAREN_MAIN.MaxlevelForNoise - 90, PRISAREN_MAIN.MaxlevelForNoise - 1}},
+            {SweepDirectionComboBox, {"Choose the direction of the sweep of the centre" + vbNewLine + "frequency of the masker: Upward or Downward."}},
+            {LoadInDataButton, {"Press this button to load input data from an .in file."}},
+            {LoadSignalButton, {"Press this button to load a signal (wav file)" + vbNewLine + "made earlier by PRISAREN."}},
+            {LoadNoiseButton, {"Press this button to load a noise (wav file)" + vbNewLine + "made earlier by PRISAREN."}},
+            {SaveInDtataButton, {"Press this button to save input data in the" + vbNewLine + "Input_data directory of the subject. Note that" + vbNewLine + "all fields must be correctly filled in."}},
+            {StartButton, {"Press this button to start the measurement."}},
+            {LowPassNoisePresentCheckBox, {If(LowPassNoisePresentCheckBox.Checked, "Untick the box if you do not want to add a low-pass noise.", "Tick the box if you want to add " + vbNewLine + "a low-pass noise to the sweeping masker")}}}
+        Return Rows(HintedControl)
+    End Function
+
+    Private Sub HintedControl_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubjectTextBox.MouseHover, EarTextBox.MouseHover, SignalFrequencyTextBox.MouseHover, SignalDurationTextBox.MouseHover, ISITextBox.MouseHover, SignalLevelTextBox.MouseHover, LowestMaskerFrequencyTextBox.MouseHover, HighestMaskerFrequencyTextBox.MouseHover, NoiseDurationTextBox.MouseHover, BandwidthTextBox.MouseHover, NoiseRateTextBox.MouseHover, InitialNoiseLevelTextBox.MouseHover, LBNCutOffFrequencyTextBox.MouseHover, LBNTotalLevelTextBox.MouseHover, SweepDirectionComboBox.MouseHover, LoadInDataButton.MouseHover, LoadSignalButton.MouseHover, LoadNoiseButton.MouseHover, SaveInDtataButton.MouseHover, StartButton.MouseHover, LowPassNoisePresentCheckBox.MouseHover
+        HelpLabel.Text = HintAndLimits(sender)(0)
+        ' As with the TEN level box, a text box can be edited only while the pointer is over it; in
+        ' ERB mode the bandwidth box stays read-only.
+        If TypeOf sender Is TextBox Then sender.ReadOnly = (sender Is BandwidthTextBox And PRISAREN_MAIN.ERBAsBandwidth)
+    End Sub
+
+    Private Sub HintedControl_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SubjectTextBox.MouseLeave, EarTextBox.MouseLeave, SignalFrequencyTextBox.MouseLeave, SignalDurationTextBox.MouseLeave, ISITextBox.MouseLeave, SignalLevelTextBox.MouseLeave, LowestMaskerFrequencyTextBox.MouseLeave, HighestMaskerFrequencyTextBox.MouseLeave, NoiseDurationTextBox.MouseLeave, BandwidthTextBox.MouseLeave, NoiseRateTextBox.MouseLeave, InitialNoiseLevelTextBox.MouseLeave, LBNCutOffFrequencyTextBox.MouseLeave, LBNTotalLevelTextBox.MouseLeave, SweepDirectionComboBox.MouseLeave, LoadInDataButton.MouseLeave, LoadSignalButton.MouseLeave, LoadNoiseButton.MouseLeave, SaveInDtataButton.MouseLeave, StartButton.MouseLeave, LowPassNoisePresentCheckBox.MouseLeave
+        HelpLabel.Text = ("")
+        If Not TypeOf sender Is TextBox Then Exit Sub
+        sender.ReadOnly = True
+        Dim Row() As Object = HintAndLimits(sender)
+        If Row(1) Is Nothing Then Exit Sub
+        ' A value that is not a number, or is outside the limits, is cleared.
+        Try
+            Dim Value As Double = Convert.ToDouble(sender.Text)
+            If If(Row(2) Is Nothing, Value = 0, Value < Row(1) Or Value > Row(2)) Then
+                MsgBox(If(Row(2) Is Nothing, "Number other than 0 expected!", "Number >= " & Row(1) & " and <= " & Row(2) & " expected!"), , "PRISAREN warning message")
+                sender.Text = ""
+            End If
+        Catch
+            sender.Text = ""
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Low-pass noise and TEN are mutually exclusive, as in TENSPLNoiseCheckBox_CheckedChanged.
+    ''' </summary>
+    Private Sub LowPassNoisePresentCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LowPassNoisePresentCheckBox.CheckedChanged
+        If LowPassNoisePresentCheckBox.Checked Then
+            PRISAREN_MAIN.LowPassNoisePresent = True
+            GroupBox2.Visible = True
+            PRISAREN_MAIN.TENSPLNoisePresent = False
+            TENSPLNoiseParametersGroupBox.Visible = False
+            TENSPLNoiseCheckBox.Checked = False
+        Else
+            PRISAREN_MAIN.LowPassNoisePresent = False
+            GroupBox2.Visible = False
+        End If
+    End Sub
+
+    Private Sub SaveConfirmationLabel_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveConfirmationLabel.MouseHover
+        ' The confirmation has been seen, so it goes until the next save.
+        SaveConfirmationLabel.Visible = False
     End Sub
 
 End Class

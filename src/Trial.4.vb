@@ -306,7 +306,7 @@ Partial Public Class Trial
                          "as a wav file."
     End Sub
 
-    Private Sub AWSaveAsButton_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AWSaveAsButton.MouseLeave
+    Private Sub AWSaveAsButton_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AWSaveAsButton.MouseLeave, AWSaveButton.MouseLeave, AWLoadButton.MouseLeave, WicherCheckBox.MouseLeave
         HelpLabel.Text = ("")
     End Sub
 
@@ -368,6 +368,11 @@ Partial Public Class Trial
         Me.Close()
     End Sub
 
+    ' A closed Trial setup is no longer present, so New Trial can open another.
+    Private Sub Trial_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        PRISAREN_MAIN.TrialSetupPresent = False
+    End Sub
+
     Private Sub HELP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
     End Sub
 
@@ -380,7 +385,156 @@ Partial Public Class Trial
 
     End Sub
 
+    ''' <summary>
+    ''' Contralateral stimulation: the ticked box adds the additional signal to the run and shows
+    ''' its parameters; unticking takes it out of the run and hides them.
+    ''' </summary>
+    Private Sub WicherCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles WicherCheckBox.CheckedChanged
+        PRISAREN_MAIN.AdditionalSignalsPresent = WicherCheckBox.Checked
+        AdditionalSignalsInOppisiteEarGroupBox.Visible = WicherCheckBox.Checked
+        WicherComboBox_MouseLeave(sender, e)
+    End Sub
+
+    Private Sub WicherCheckBox_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WicherCheckBox.MouseHover
+        If Not WicherCheckBox.Checked Then HelpLabel.Text = ("Tick the box if you want an additional signal" + vbNewLine + _
+                                                         "in the opposite ear during the run")
+        If WicherCheckBox.Checked Then HelpLabel.Text = ("Untick the box if you do not want an additional signal.")
+    End Sub
+
+    ''' <summary>
+    ''' The type in the list becomes SelectiononOfAdditionalSignals, and the rows show the
+    ''' parameters of that type in the order AWSaveAsButton_Click writes them; the other rows are
+    ''' hidden, and all of them for a text that is no type. A choice made in the drop-down list
+    ''' leaves the pointer off the box, so the choice itself also lays the rows out.
+    ''' </summary>
+    Private Sub WicherComboBox_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WicherComboBox.MouseLeave, WicherComboBox.SelectedIndexChanged
+        Dim LowCut As String = "Low cut-off frequency [Hz]", HighCut As String = "High cut-off frequency [Hz]"
+        Dim Frequency As String = "Frequency [Hz]", Level As String = "Level [dB SPL]"
+        Dim Rate As String = "Modulation rate [Hz]", Depth As String = "Modulation depth (0 - 1)"
+        Dim Parameters() As String = {}
+        Dim Labels() As Label = {AddSigsLabel1, AddSigsLabel2, AddSigsLabel3, AddSigsLabel4, AddSigsLabel5, AddSigsLabel6, AddSigsLabel7}
+        Dim Boxes() As TextBox = {AddSigSTextBox1, AddSigsTextBox2, AddsigsTextBox3, AddSigsTextBox4, AddsigsTextBox5, AddsigsTextBox6, AddSigsTextBox7}
+
+        HelpLabel.Text = ("")
+        PRISAREN_MAIN.SelectiononOfAdditionalSignals = WicherComboBox.Text
+        Select Case WicherComboBox.Text
+            Case "Band of Noise", "Pink Noise (band)" : Parameters = {LowCut, HighCut, Level}
+            Case "AM Band of Noise" : Parameters = {LowCut, HighCut, Level, Rate, Depth}
+            Case "Tone" : Parameters = {Frequency, Level}
+            Case "AM Tone", "FM Tone" : Parameters = {Frequency, Level, Rate, Depth}
+        End Select
+        For Row As Integer = 0 To Labels.Length - 1
+            Labels(Row).Visible = Row < Parameters.Length
+            Boxes(Row).Visible = Row < Parameters.Length
+            Boxes(Row).ReadOnly = True
+            If Row < Parameters.Length Then Labels(Row).Text = Parameters(Row)
+        Next
+    End Sub
+
+    Private Sub WicherComboBox_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WicherComboBox.MouseHover
+        WicherComboBox_MouseLeave(sender, e)
+        HelpLabel.Text = "Choose the signal to be played in the opposite ear." + vbNewLine + _
+                         "Its parameters are shown below the list."
+    End Sub
+
+    Private Sub AddSigSTextBox1_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddSigSTextBox1.MouseHover, AddSigsTextBox2.MouseHover, AddsigsTextBox3.MouseHover, AddSigsTextBox4.MouseHover, AddsigsTextBox5.MouseHover
+        ' As the other boxes, a parameter box can be edited only while the pointer is over it.
+        CType(sender, TextBox).ReadOnly = False
+        HelpLabel.Text = "Enter the parameter of the additional signal" + vbNewLine + _
+                         "named on the left."
+    End Sub
+
+    Private Sub AddSigSTextBox1_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddSigSTextBox1.MouseLeave, AddSigsTextBox2.MouseLeave, AddsigsTextBox3.MouseLeave, AddSigsTextBox4.MouseLeave, AddsigsTextBox5.MouseLeave
+        HelpLabel.Text = ("")
+        CType(sender, TextBox).ReadOnly = True
+    End Sub
+
+    Private Sub AWLoadButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AWLoadButton.Click
+        Dim LoadDialog As New OpenFileDialog
+        LoadDialog.Filter = "Additional signal parameters|*.in"
+        LoadDialog.InitialDirectory = PRISAREN_MAIN.ApplicationRootDirectory + "\Input_data\AddSigsPar"
+        LoadDialog.Title = "Loading additional input data from .in file"
+        If LoadDialog.ShowDialog = Windows.Forms.DialogResult.OK Then LoadAdditionalSignalParameters(LoadDialog.FileName)
+        IO.Directory.SetCurrentDirectory(PRISAREN_MAIN.ApplicationRootDirectory)
+    End Sub
+
+    ''' <summary>
+    ''' Restores the type and the boxes from an .in file as AWSaveAsButton_Click and
+    ''' InputFileCreation write it: the type on the second line, the values of boxes 1 to 5 on the
+    ''' lines after it (a missing line empties its box).
+    ''' </summary>
+    Public Sub LoadAdditionalSignalParameters(ByVal FileName As String)
+        Dim InAWDataList() As String = IO.File.ReadAllLines(FileName)
+        Dim Boxes() As TextBox = {AddSigSTextBox1, AddSigsTextBox2, AddsigsTextBox3, AddSigsTextBox4, AddsigsTextBox5}
+        WicherComboBox.Text = InAWDataList(1)
+        WicherComboBox_MouseLeave(WicherComboBox, EventArgs.Empty)
+        For Row As Integer = 0 To Boxes.Length - 1
+            If Row + 2 < InAWDataList.Length Then Boxes(Row).Text = InAWDataList(Row + 2) Else Boxes(Row).Text = ""
+        Next
+    End Sub
+
+    Private Sub AWLoadButton_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AWLoadButton.MouseHover
+        HelpLabel.Text = "Press this button to load the parameters of the" + vbNewLine + _
+                         "contralateral stimulus from an .in file."
+    End Sub
+
+    ''' <summary>
+    ''' Reads the boxes of the chosen type into AddSigs and checks them: every frequency (and the
+    ''' modulation rate) above 1 Hz and below the Nyquist frequency, the low cut-off below the high
+    ''' one, the level from MaxlevelForNoise - 90 to MaxlevelForNoise for a noise and from
+    ''' MinLevelForSine to MaxlevelForSine for a tone, the depth from 0 to 1. On a failure it warns
+    ''' and returns False.
+    ''' </summary>
     Public Function AWInputDataValidation() As Boolean
-        Throw New NotImplementedException("Contralateral additional signals")
+        Dim Kind As String = PRISAREN_MAIN.SelectiononOfAdditionalSignals & ""
+        Dim IsTone As Boolean = Kind.EndsWith("Tone")
+        Dim Modulated As Boolean = Kind.StartsWith("AM") Or Kind = "FM Tone"
+        Dim Nyquist As Double = 0.5 * PRISAREN_MAIN.SamplingRate
+        Dim LowCut, HighCut, Level, Rate, Depth As Double
+        Dim Warning As String = ""
+
+        If Not WicherComboBox.Items.Contains(Kind) Then
+            Warning = "Choose the additional signal from the list."
+        Else
+            Try
+                ' A tone's frequency is taken as both cut-offs, so that the range check below serves both.
+                If IsTone Then
+                    LowCut = Convert.ToDouble(AddSigSTextBox1.Text) : HighCut = LowCut
+                    Level = Convert.ToDouble(AddSigsTextBox2.Text)
+                    If Modulated Then Rate = Convert.ToDouble(AddsigsTextBox3.Text) : Depth = Convert.ToDouble(AddSigsTextBox4.Text)
+                    AddSigs.FrequencyOfAddedTone = LowCut : AddSigs.LevelOfAddedTone = Level
+                Else
+                    LowCut = Convert.ToDouble(AddSigSTextBox1.Text)
+                    HighCut = Convert.ToDouble(AddSigsTextBox2.Text)
+                    Level = Convert.ToDouble(AddsigsTextBox3.Text)
+                    If Modulated Then Rate = Convert.ToDouble(AddSigsTextBox4.Text) : Depth = Convert.ToDouble(AddsigsTextBox5.Text)
+                    If Kind = "Pink Noise (band)" Then
+                        AddSigs.LowCutoffFrequencyOfBandOfPinkNoise = LowCut : AddSigs.HighCutoffFrequencyOfBandOPinkfNoise = HighCut : AddSigs.LevelOfPinkNoise = Level
+                    Else
+                        AddSigs.LowCutoffFrequencyOfBandOfNoise = LowCut : AddSigs.HighCutoffFrequencyOfBandOfNoise = HighCut : AddSigs.LevelOfBandOfNoise = Level
+                    End If
+                End If
+                AddSigs.ModulationRateOfAddedSignal = Rate : AddSigs.ModulationDepthOfAddedSignal = Depth
+            Catch
+                Warning = "Fill in all the parameters of the additional signal."
+            End Try
+        End If
+
+        If Warning <> "" Then
+        ElseIf LowCut <= 1 Or HighCut >= Nyquist Or (Modulated And (Rate <= 1 Or Rate >= Nyquist)) Then
+            Warning = "Frequencies must be higher than 1 Hz and lower than the Nyquist frequency (" & Nyquist & " Hz)."
+        ElseIf LowCut >= HighCut And Not IsTone Then
+            Warning = "The low cut-off frequency must be lower than the high cut-off frequency."
+        ElseIf Not IsTone And (Level < PRISAREN_MAIN.MaxlevelForNoise - 90 Or Level > PRISAREN_MAIN.MaxlevelForNoise) Then
+            Warning = "The level of the noise must be from " & (PRISAREN_MAIN.MaxlevelForNoise - 90) & " to " & PRISAREN_MAIN.MaxlevelForNoise & " dB SPL."
+        ElseIf IsTone And (Level < PRISAREN_MAIN.MinLevelForSine Or Level > PRISAREN_MAIN.MaxlevelForSine) Then
+            Warning = "The level of the tone must be from " & PRISAREN_MAIN.MinLevelForSine & " to " & PRISAREN_MAIN.MaxlevelForSine & " dB SPL."
+        ElseIf Depth < 0 Or Depth > 1 Then
+            Warning = "The modulation depth must be from 0 to 1."
+        End If
+
+        If Warning = "" Then Return True
+        MsgBox(Warning, MsgBoxStyle.OkOnly, " PRISAREN warning message")
+        Return False
     End Function
 End Class
