@@ -25,6 +25,7 @@ Public Class SWPTCCDraw
             PRISAREN_MAIN.ThresholdToolStripMenuItem.Enabled = True
             PRISAREN_MAIN.NewTrialToolStripMenuItem.Enabled = True
             PRISAREN_MAIN.ReadOutFileToolStripMenuItem.Enabled = True
+            PRISAREN_MAIN.OptionsToolStripMenu.Enabled = True
             PRISAREN_MAIN.TrialSetupPresent = False
         End If
     End Sub
