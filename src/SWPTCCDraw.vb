@@ -134,31 +134,6 @@ Public Class SWPTCCDraw
                 If WithRegression Then
                     g.DrawString(RegressionText(), TextFont, Brushes.DarkGreen, 10, 52)
                 End If
-
-                ' The legend, at the right of the text.
-                Dim LX As Single = W - 215
-                Dim LY As Single = 8
-                g.DrawLine(Pens.Gray, LX, LY + 7, LX + 25, LY + 7)
-                g.DrawEllipse(Pens.Gray, LX + 10, LY + 4.5!, 5, 5)
-                g.DrawString("reversals", TextFont, Brushes.Black, LX + 32, LY)
-                LY += 16
-                Using TPMAPen As New Pen(Color.Red, 2)
-                    g.DrawLine(TPMAPen, LX, LY + 7, LX + 25, LY + 7)
-                End Using
-                g.DrawString("two-point moving average", TextFont, Brushes.Black, LX + 32, LY)
-                LY += 16
-                DrawSignalMark(g, New PointF(LX + 12.5!, LY + 7))
-                g.DrawString("signal", TextFont, Brushes.Black, LX + 32, LY)
-                LY += 16
-                DrawTipMark(g, New PointF(LX + 12.5!, LY + 7))
-                g.DrawString("tip", TextFont, Brushes.Black, LX + 32, LY)
-                If WithRegression Then
-                    LY += 16
-                    Using RegressionPen As New Pen(Color.Green, 2)
-                        g.DrawLine(RegressionPen, LX, LY + 7, LX + 25, LY + 7)
-                    End Using
-                    g.DrawString("regression lines", TextFont, Brushes.Black, LX + 32, LY)
-                End If
             End Using
         End Using
 

@@ -102,16 +102,6 @@ Partial Public Class Trial
         End If
     End Sub
 
-    Private Sub PrevieWButton_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevieWButton.MouseHover
-        HelpLabel.Text = "Press this button to listen to the signal with the" + vbNewLine + _
-                         "masker at the lowest centre frequency, at the signal" + vbNewLine + _
-                         "frequency and at the highest centre frequency."
-    End Sub
-
-    Private Sub PrevieWButton_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrevieWButton.MouseLeave
-        HelpLabel.Text = ("")
-    End Sub
-
     ' The menu entries that Preview's BACK (and the end of a run) enable again.
     Private Sub DisableMainMenu()
         PRISAREN_MAIN.SettingsToolStripMenuItem.Enabled = False
