@@ -29,7 +29,7 @@ Public Class Preview
         ' same name stands in for regeneration. A parameter that affects the noise but is left out
         ' of the name would make a stale file get reused. The frequency appears twice because it
         ' is passed twice to halas.
-        PRISAREN_MAIN.NoiseFileNamePreview = "SwNoise_" & Convert.ToString(PRISAREN_MAIN.LFrequency) & "_Hz_" & Convert.ToString(PRISAREN_MAIN.LFrequency) & "_Hz_Band=" & Convert.ToString(PRISAREN_MAIN.Bandwidth) & "_Hz_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz_Dur=" & Convert.ToString(PrevievDuration) & "s_" & Direction & "_Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.wav"
+        PRISAREN_MAIN.NoiseFileNamePreview = "SwNoise_" & Convert.ToString(PRISAREN_MAIN.LFrequency) & "_Hz_" & Convert.ToString(PRISAREN_MAIN.LFrequency) & "_Hz_Band=" & If(PRISAREN_MAIN.ERBAsBandwidth, "ONE_ERB", Convert.ToString(PRISAREN_MAIN.Bandwidth) & "_Hz") & "_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz_Dur=" & Convert.ToString(PrevievDuration) & "s_" & Direction & "_Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.wav"
         If Not (System.IO.Directory.Exists(PRISAREN_MAIN.ApplicationRootDirectory & "\PrevNoise")) Then
             System.IO.Directory.CreateDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\PrevNoise")
         End If
@@ -93,7 +93,7 @@ Public Class Preview
         Else
             Direction = "REV"
         End If
-        PRISAREN_MAIN.NoiseFileNamePreview = "SwNoise_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_Band=" & Convert.ToString(PRISAREN_MAIN.Bandwidth) & "_Hz_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz_Dur=" & Convert.ToString(PrevievDuration) & "s_" & Direction & "_Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.wav"
+        PRISAREN_MAIN.NoiseFileNamePreview = "SwNoise_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_" & Convert.ToString(PRISAREN_MAIN.SignalFrequency) & "_Hz_Band=" & If(PRISAREN_MAIN.ERBAsBandwidth, "ONE_ERB", Convert.ToString(PRISAREN_MAIN.Bandwidth) & "_Hz") & "_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz_Dur=" & Convert.ToString(PrevievDuration) & "s_" & Direction & "_Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.wav"
 
         If Not (System.IO.Directory.Exists(PRISAREN_MAIN.ApplicationRootDirectory & "\PrevNoise")) Then
             System.IO.Directory.CreateDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\PrevNoise")
@@ -148,7 +148,7 @@ Public Class Preview
             Direction = "REV"
         End If
 
-        PRISAREN_MAIN.NoiseFileNamePreview = "SwNoise_" & Convert.ToString(PRISAREN_MAIN.HFrequency) & "_Hz_" & Convert.ToString(PRISAREN_MAIN.HFrequency) & "_Hz_Band=" & Convert.ToString(PRISAREN_MAIN.Bandwidth) & "_Hz_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz_Dur=" & Convert.ToString(PrevievDuration) & "s_" & Direction & "_Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.wav"
+        PRISAREN_MAIN.NoiseFileNamePreview = "SwNoise_" & Convert.ToString(PRISAREN_MAIN.HFrequency) & "_Hz_" & Convert.ToString(PRISAREN_MAIN.HFrequency) & "_Hz_Band=" & If(PRISAREN_MAIN.ERBAsBandwidth, "ONE_ERB", Convert.ToString(PRISAREN_MAIN.Bandwidth) & "_Hz") & "_SR=" & Convert.ToString(PRISAREN_MAIN.SamplingRate) & "_Hz_Dur=" & Convert.ToString(PrevievDuration) & "s_" & Direction & "_Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN_MAIN.SoundCardResolution) & "B.wav"
 
         If Not (System.IO.Directory.Exists(PRISAREN_MAIN.ApplicationRootDirectory & "\PrevNoise")) Then
             System.IO.Directory.CreateDirectory(PRISAREN_MAIN.ApplicationRootDirectory & "\PrevNoise")

@@ -170,6 +170,7 @@ Partial Public Class Trial
             InputDataFormated(12) = CStr(My.Forms.PRISAREN_MAIN.HFrequency)
             InputDataFormated(13) = CStr(My.Forms.PRISAREN_MAIN.NoiseDuration)
             InputDataFormated(14) = CStr(My.Forms.PRISAREN_MAIN.Bandwidth)
+            If PRISAREN_MAIN.ERBAsBandwidth = True Then InputDataFormated(14) = "ERB"
             If My.Forms.PRISAREN_MAIN.CentreFDirection = True Then InputDataFormated(15) = "Upward"
             If My.Forms.PRISAREN_MAIN.CentreFDirection = False Then InputDataFormated(15) = "Downward"
             InputDataFormated(16) = CStr(My.Forms.PRISAREN_MAIN.NoiseRate)
@@ -184,6 +185,12 @@ Partial Public Class Trial
                 InputDataFormated(19) = "False"
                 InputDataFormated(20) = "100"
                 InputDataFormated(21) = "-10"
+            End If
+            If My.Forms.PRISAREN_MAIN.TENSPLNoisePresent = True Then
+                InputDataFormated(18) = "TEN (SPL) Noise Section"
+                InputDataFormated(19) = "True"
+                InputDataFormated(20) = CStr(PRISAREN_MAIN.TENSPLLevel)
+                InputDataFormated(21) = "TEN SPL"
             End If
             InputDataFormated(22) = "End of Input file"
             Dim FileName As String = My.Forms.PRISAREN_MAIN.Subject + ".in"

@@ -59,6 +59,7 @@ Partial Public Class Trial
                 InputDataList(12) = PRISAREN_MAIN.HFrequency
                 InputDataList(13) = PRISAREN_MAIN.NoiseDuration
                 InputDataList(14) = PRISAREN_MAIN.Bandwidth
+                If PRISAREN_MAIN.ERBAsBandwidth Then InputDataList(14) = "ERB"
                 If PRISAREN_MAIN.CentreFDirection Then
                     InputDataList(15) = "Upward"
                 End If

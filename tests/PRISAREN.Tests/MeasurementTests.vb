@@ -7,8 +7,8 @@ Imports System.Windows.Forms
 Public Class MeasurementTests
 
     ''' <summary>Starts PRISAREN and fills Trial as a user does, with a 1 s sweep from 500 to 2000 Hz.</summary>
-    Private Function StartWithShortInput(ByVal ExperimentType As Integer) As String
-        Dim Folder = StartPRISAREN(ExperimentType)
+    Private Function StartWithShortInput(ByVal ExperimentType As Integer, ByVal ParamArray args() As String) As String
+        Dim Folder = StartPRISAREN(ExperimentType, args)
         PRISAREN.PRISAREN_MAIN.PlotInRealTime = False
         Dim T = TrialForm
         Dim Input As New Dictionary(Of TextBox, String) From {{T.SubjectTextBox, "Tester"}, {T.EarTextBox, "L"}, {T.SignalFrequencyTextBox, "1000"}, {T.SignalDurationTextBox, "0.1"},
@@ -135,9 +135,11 @@ Public Class MeasurementTests
         Assert.False(Directory.Exists(Path.Combine(Root, "Output_data")))
     End Sub
 
-    <Fact>
-    Public Sub PreviewLabelsPlayTheirPreviewsAndBackReturnsToTrial()
-        Dim Root = StartWithShortInput(2)
+    <Theory>
+    <InlineData("LPN")>
+    <InlineData("ERB")>
+    Public Sub PreviewLabelsPlayTheirPreviewsAndBackReturnsToTrial(ByVal Argument As String)
+        Dim Root = StartWithShortInput(2, Argument)
         TrialForm.LowPassNoisePresentCheckBox.Checked = True
         Raise(TrialForm.PrevieWButton, "MouseHover")
         Assert.Contains("listen to the signal with the", TrialForm.HelpLabel.Text)
@@ -168,6 +170,7 @@ Public Class MeasurementTests
         Assert.True(TrialForm.Visible And Not Preview.Visible)
         Assert.False(Main.PreviewMode)
         Assert.Equal({True, True, True, True, True}, MenuEnabled())
+        PRISAREN.PRISAREN_MAIN.ERBAsBandwidth = False
     End Sub
 
     <Theory>

@@ -80,9 +80,9 @@ Public Module TestSupport
 
     ''' <summary>
     ''' Starts PRISAREN as the launcher does, in a new working folder (NewWorkFolder) with the given
-    ''' arguments and experiment type: new main and Trial windows, the main window shown (its Load shows
-    ''' Trial). Trial.calrelin, PRISAREN's own flag, stands for the suite's running process. Returns the
-    ''' working folder.
+    ''' arguments and experiment type: new main and Trial windows, ERB mode off as in a new process, the
+    ''' main window shown (its Load shows Trial). Trial.calrelin, PRISAREN's own flag, stands for the
+    ''' suite's running process. Returns the working folder.
     ''' </summary>
     Public Function StartPRISAREN(ByVal ExperimentType As Integer, ByVal ParamArray args() As String) As String
         PRISAREN.My.MyProject.Forms.Trial = Nothing
@@ -90,6 +90,7 @@ Public Module TestSupport
         Dim Folder As String = NewWorkFolder()
         File.WriteAllText(Path.Combine(Folder, "PRISAREN", "Exp_type.txt"), CStr(ExperimentType))
         SetCommandLine(args)
+        PRISAREN.PRISAREN_MAIN.ERBAsBandwidth = False
         PRISAREN.Trial.calrelin = True
         Main.Show()
         Application.DoEvents()

@@ -118,27 +118,39 @@ Public Class TrialSetupTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub SaveWritesTheSubjectsInputFileAndPictureThatLoadReadsBack()
-        Dim Folder = StartWithExample("PRISAREN/Example/Example.in")
-        Dim T = TrialForm
-        T.SubjectTextBox.Text = "Ann"
-        T.SignalFrequencyTextBox.Text = "1200"
-        T.SweepDirectionComboBox.Text = "Downward"
-        Assert.Empty(AnswerMessageBoxes(Sub() T.SaveInDtataButton.PerformClick()))
-        Dim Saved = Path.Combine(Folder, "PRISAREN/Input_data/Ann/Ann")
-        Assert.Equal({"Input data to PRISAREN software", "Ann", "L", "1200", "Downward", "False", "End of Input file"},
-                     File.ReadAllLines(Saved & ".in").Where(Function(Line, i) {0, 5, 6, 7, 15, 19, 22}.Contains(i)).ToArray())
-        Assert.Equal({&HFF, &HD8}, File.ReadAllBytes(Saved & ".jpg").Take(2).Select(Function(b) CInt(b)).ToArray())
-        Assert.True(T.SaveConfirmationLabel.Visible)
-        Assert.Equal("saved in ..\in_data\Ann directory", T.SaveConfirmationLabel.Text)
-        Assert.True(Main.SaveInputDataMark)
-        Raise(T.SaveConfirmationLabel, "MouseHover")
-        Assert.False(T.SaveConfirmationLabel.Visible)
-        ' Other data, then the saved file again: the same fields come back.
-        T.LoadInputData(Path.Combine(Folder, "PRISAREN/Input_data/PRISAREN_LPN/ExampleLPN/ExampleLPN.in"))
-        T.LoadInputData(Saved & ".in")
-        Assert.Equal({"Ann", "1200", "Downward", "False"}, {T.SubjectTextBox.Text, T.SignalFrequencyTextBox.Text, T.SweepDirectionComboBox.Text, CStr(T.LowPassNoisePresentCheckBox.Checked)})
+    <Theory>
+    <InlineData("PRISAREN/Example/Example.in")>
+    <InlineData("PRISAREN_TEN/ExampleTEN/ExampleTEN.in")>
+    <InlineData("PRISAREN_ERB/ExampleERB/ExampleERB.in")>
+    Public Sub SaveWritesTheSubjectsInputFileAndPictureThatLoadReadsBack(ByVal Example As String)
+        Try
+            Dim Folder = StartWithExample(Example)
+            Dim T = TrialForm
+            Dim TEN As Boolean = Example.Contains("TEN"), ERB As Boolean = Example.Contains("ERB")
+            T.SubjectTextBox.Text = "Ann"
+            T.SignalFrequencyTextBox.Text = "1200"
+            T.SweepDirectionComboBox.Text = "Downward"
+            T.TENLevelTextBox.Text = "25"
+            Assert.Empty(AnswerMessageBoxes(Sub() T.SaveInDtataButton.PerformClick()))
+            Dim Saved = Path.Combine(Folder, "PRISAREN/Input_data/Ann/Ann")
+            Assert.Equal({"Input data to PRISAREN software", "Ann", "L", "1200", If(ERB, "ERB", "100"), "Downward", CStr(TEN), "End of Input file"},
+                         File.ReadAllLines(Saved & ".in").Where(Function(Line, i) {0, 5, 6, 7, 14, 15, 19, 22}.Contains(i)).ToArray())
+            Assert.Equal({&HFF, &HD8}, File.ReadAllBytes(Saved & ".jpg").Take(2).Select(Function(b) CInt(b)).ToArray())
+            Assert.True(T.SaveConfirmationLabel.Visible)
+            Assert.Equal("saved in ..\in_data\Ann directory", T.SaveConfirmationLabel.Text)
+            Assert.True(Main.SaveInputDataMark)
+            Raise(T.SaveConfirmationLabel, "MouseHover")
+            Assert.False(T.SaveConfirmationLabel.Visible)
+            ' Other data, then the saved file again: the same fields come back.
+            T.LoadInputData(Path.Combine(Folder, "PRISAREN/Input_data/PRISAREN_LPN/ExampleLPN/ExampleLPN.in"))
+            T.TENLevelTextBox.Text = ""
+            T.LoadInputData(Saved & ".in")
+            Assert.Equal({"Ann", "1200", "Downward", If(ERB, "ERB", "100"), "False", CStr(TEN), If(TEN, "25", "")},
+                         {T.SubjectTextBox.Text, T.SignalFrequencyTextBox.Text, T.SweepDirectionComboBox.Text, T.BandwidthTextBox.Text, CStr(T.LowPassNoisePresentCheckBox.Checked), CStr(T.TENSPLNoiseCheckBox.Checked), T.TENLevelTextBox.Text})
+            Assert.Equal(ERB, PRISAREN.PRISAREN_MAIN.ERBAsBandwidth)
+        Finally
+            PRISAREN.PRISAREN_MAIN.ERBAsBandwidth = False
+        End Try
     End Sub
 
     <Fact>
