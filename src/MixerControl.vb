@@ -395,7 +395,7 @@ Public Class MixerControl
     '''</summary>
     Private Declare Function mixerSetControlDetails Lib "winmm.dll" (ByVal hmxobj As Integer, ByRef pmxcd As MIXERCONTROLDETAILS, ByVal fdwDetails As Integer) As Integer
 
-    Private Declare Sub CopyPtrFromStruct Lib "kernel32" Alias "RtlMoveMemory" (ByVal ptr As Long, ByVal [struct] As MIXERCONTROLDETAILS_UNSIGNED, ByVal cb As Long)
+    Private Declare Sub CopyPtrFromStruct Lib "kernel32" Alias "RtlMoveMemory" (ByVal ptr As Long, ByRef [struct] As MIXERCONTROLDETAILS_UNSIGNED, ByVal cb As Long)
 
     Private uMixerControls As MIXERCONTROL() = New MIXERCONTROL(20) {}
     Private hMixerHandle As Long
@@ -411,9 +411,9 @@ Public Class MixerControl
         Dim mxcd As MIXERCONTROLDETAILS = New MIXERCONTROLDETAILS
         Dim mxcdU As MIXERCONTROLDETAILS_UNSIGNED = New MIXERCONTROLDETAILS_UNSIGNED
         mxc = New MIXERCONTROL()
-        ' -1 stays in vCurrentVol only when the line lookup below fails. Once the line is found,
-        ' the value read further down replaces it. IsMuteFunction counts -1 as muted, while
-        ' IsMasterMuteFunction and IsOutLineMute count it as not muted.
+        ' -1 stays in vCurrentVol when the line lookup, the control lookup or the value query
+        ' below fails. IsMuteFunction counts -1 as muted, while IsMasterMuteFunction and
+        ' IsOutLineMute count it as not muted.
         vCurrentVol = -1
         ' Get dwLineID
         mxl.cbStruct = System.Runtime.InteropServices.Marshal.SizeOf(mxl)
@@ -454,6 +454,7 @@ Public Class MixerControl
             Else
                 GetVolumeControl = False
             End If
+            System.Runtime.InteropServices.Marshal.FreeCoTaskMem(mxlc.pamxctrl)
 
             ' Get the control value
             Dim cbDetailsX As Integer = System.Runtime.InteropServices.Marshal.SizeOf(GetType(MIXERCONTROLDETAILS))
@@ -466,11 +467,16 @@ Public Class MixerControl
             mxcd.cChannels = 1
             mxcd.item = 0
             mxcd.cbDetails = cbDetails
-            rc = mixerGetControlDetailsA(hmixer, mxcd, MIXER_GETCONTROLDETAILSF_VALUE)
+            ' The value is queried only for a control that was found, and reported only when the
+            ' query succeeds.
+            If rc = 0 Then rc = mixerGetControlDetailsA(hmixer, mxcd, MIXER_GETCONTROLDETAILSF_VALUE)
             ' With one channel the driver writes a single DWORD, and that becomes the reported
             ' value.
-            mxcdU = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(mxcd.paDetails, GetType(MIXERCONTROLDETAILS_UNSIGNED)), MIXERCONTROLDETAILS_UNSIGNED)
-            vCurrentVol = mxcdU.dwValue
+            If rc = 0 Then
+                mxcdU = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(mxcd.paDetails, GetType(MIXERCONTROLDETAILS_UNSIGNED)), MIXERCONTROLDETAILS_UNSIGNED)
+                vCurrentVol = mxcdU.dwValue
+            End If
+            System.Runtime.InteropServices.Marshal.FreeCoTaskMem(mxcd.paDetails)
         Else
             GetVolumeControl = False
         End If
@@ -505,6 +511,7 @@ Public Class MixerControl
 
         ' Flag 0 is MIXER_SETCONTROLDETAILSF_VALUE.
         rc = mixerSetControlDetails(hmixer, mxcd, 0)
+        System.Runtime.InteropServices.Marshal.FreeCoTaskMem(mxcd.paDetails)
         If rc = 0 Then
             SetVolumeControl = True
         Else
@@ -601,7 +608,7 @@ Public Class MixerControl
     ''' <summary>
     ''' Reads the volume control of the first line whose type is OutputLineName, a
     ''' MIXERLINE_COMPONENTTYPE_* value. The result is in the control's own units, or -1 when no
-    ''' such line exists. The handle used throughout is PRISAREN_MAIN.MixerNumber.
+    ''' such line or control exists. The handle used throughout is PRISAREN_MAIN.MixerNumber.
     ''' </summary>
     Public Function GetOutVolume(ByVal MixerNumber As Integer, ByVal OutputLineName As Integer) As Integer
         Dim vCurrentVolume As Integer
@@ -635,8 +642,7 @@ Public Class MixerControl
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         mixerOpen(PRISAREN_MAIN.MixerNumber, 0, 0, 0, MIXER_OBJECTF_MIXER)
         Dim ControlType As Integer = MIXERCONTROL_CONTROLTYPE_VOLUME
-        GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, ControlType, mxc, vCurrentVolume)
-        SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, NewVolume)
+        If GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, ControlType, mxc, vCurrentVolume) Then SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, NewVolume)
         mixerClose(PRISAREN_MAIN.MixerNumber)
 
     End Sub
@@ -648,8 +654,7 @@ Public Class MixerControl
         Dim vCurrentVolume As Integer
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         mixerOpen(PRISAREN_MAIN.MixerNumber, 0, 0, 0, MIXER_OBJECTF_MIXER)
-        GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, ControlType, mxc, vCurrentVolume)
-        SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, NewVolume)
+        If GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, ControlType, mxc, vCurrentVolume) Then SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, NewVolume)
         mixerClose(PRISAREN_MAIN.MixerNumber)
     End Sub
     ''' <summary>
@@ -662,6 +667,7 @@ Public Class MixerControl
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         mixerOpen(PRISAREN_MAIN.MixerNumber, 0, 0, 0, MIXER_OBJECTF_MIXER)
         GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, MIXERCONTROL_CONTROLTYPE_MUTE, mxc, vCurrentVolume)
+        mixerClose(PRISAREN_MAIN.MixerNumber)
         If vCurrentVolume = 1 Then
             IsOutLineMute = True
         End If
@@ -679,8 +685,7 @@ Public Class MixerControl
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         mixerOpen(PRISAREN_MAIN.MixerNumber, 0, 0, 0, MIXER_OBJECTF_MIXER)
         Dim ControlType As Integer = MIXERCONTROL_CONTROLTYPE_VOLUME
-        GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, MIXERCONTROL_CONTROLTYPE_MUTE, mxc, vCurrentVolume)
-        SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, 1)
+        If GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, MIXERCONTROL_CONTROLTYPE_MUTE, mxc, vCurrentVolume) Then SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, 1)
         mixerClose(PRISAREN_MAIN.MixerNumber)
 
     End Sub
@@ -690,8 +695,7 @@ Public Class MixerControl
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         mixerOpen(PRISAREN_MAIN.MixerNumber, 0, 0, 0, MIXER_OBJECTF_MIXER)
         Dim ControlType As Integer = MIXERCONTROL_CONTROLTYPE_VOLUME
-        GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, MIXERCONTROL_CONTROLTYPE_MUTE, mxc, vCurrentVolume)
-        SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, 0)
+        If GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, MIXERCONTROL_CONTROLTYPE_MUTE, mxc, vCurrentVolume) Then SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, 0)
         mixerClose(PRISAREN_MAIN.MixerNumber)
     End Sub
 
@@ -715,6 +719,7 @@ Public Class MixerControl
         Else
 
             GetVolumeControl(hMixer, MIXERLINE_COMPONENTTYPE_DST_SPEAKERS, MIXERCONTROL_CONTROLTYPE_MUTE, mxc, vcurrentvol)
+            mixerClose(hMixer)
 
             If vcurrentvol = 1 Then
                 Boolean1 = True
@@ -748,6 +753,7 @@ Public Class MixerControl
         Else
 
             GetVolumeControl(hMixer, ComponentType, MIXERCONTROL_CONTROLTYPE_MUTE, mxc, vcurrentvol)
+            mixerClose(hMixer)
 
             If vcurrentvol = 1 Or vcurrentvol = -1 Then
                 Boolean1 = True

@@ -28,8 +28,8 @@ Public Class Win7Mixer
 	End Structure
 
 	''' <summary>
-	''' Both arrays hold 101 entries until GetActiveCurrentMixerLinesWin7 shrinks MixerLines to the
-	''' number of active endpoints.
+	''' Both arrays hold 101 entries until GetActiveCurrentMixerLinesWin7 sizes MixerLines to the
+	''' number of active endpoints, anew at each call.
 	''' </summary>
 	Public MyMixer(100) As MixerStructure
 	Public MixerLines(100) As ActiveMixeLineStructuteWin7
@@ -51,6 +51,7 @@ Public Class Win7Mixer
 		Dim Count As Integer = 0
 		Dim i As Integer
 
+		ReDim MixerLines(devices.Count - 1)
 		For i = 0 To devices.Count - 1
 
 			If devices(i).State = EDeviceState.DEVICE_STATE_ACTIVE Then
@@ -143,13 +144,14 @@ Public Class Win7Mixer
 				Next i
 				ReDim Preserve Dummy(k - 1)
 				' Refreshes MixerLines so that saved line i goes to the i-th active endpoint. This
-				' works only while the device order is unchanged since saving.
+				' works only while the device order is unchanged since saving; saved lines beyond
+				' the active endpoints are skipped.
 				GetActiveCurrentMixerLinesWin7()
 
 				Dim DevEnum As New MMDeviceEnumerator
 				Dim Devices As MMDeviceCollection = DevEnum.EnumerateAudioEndPoints(EDataFlow.eAll, EDeviceState.DEVICE_STATEMASK_ALL)
 				Dim Device As MMDevice
-				For i = 0 To Dummy.Length - 1 Step 1
+				For i = 0 To Math.Min(Dummy.Length, MixerLines.Length) - 1 Step 1
 					Device = Devices(MixerLines(i).LineIndex)
 
 					' Both the save and this parse use the current culture, so the text

@@ -1,5 +1,6 @@
 /* Stand-in for winmm.dll's mixer functions as PRISAREN's MixerControl declares them:
- * one mixer device whose lines each have a volume and a mute control, kept in memory.
+ * one mixer device whose lines each have a volume and a mute control, kept in memory; the
+ * analog source line, as on many cards, has a volume control only.
  *
  * The structures follow how Mono marshals MixerControl's VB structures on 64-bit Linux:
  * they have no StructLayout attribute, so VB makes them Sequential and Mono ignores their
@@ -38,6 +39,7 @@
 #define MIXERLINE_COMPONENTTYPE_DST_WAVEIN   7
 #define MIXERLINE_COMPONENTTYPE_SRC_FIRST    4096
 #define MIXERLINE_COMPONENTTYPE_SRC_WAVEOUT  4104
+#define MIXERLINE_COMPONENTTYPE_SRC_ANALOG   4106
 
 #define MIXERCONTROL_CONTROLF_UNIFORM    1u
 #define MIXERCONTROL_CONTROLTYPE_MUTE    536936450u
@@ -79,7 +81,8 @@ _Static_assert(sizeof(MIXERLINECONTROLS) == 32, "MIXERLINECONTROLS");
 _Static_assert(sizeof(MIXERCONTROLDETAILS) == 32, "MIXERCONTROLDETAILS");
 
 /* The lines: every MIXERLINE_COMPONENTTYPE_* of MixerControl.vb. The sources are connected
- * to the speakers destination. Each line has control 0 = volume, 1 = mute. */
+ * to the speakers destination. Each line has control 0 = volume, 1 = mute, but for the analog
+ * source, which has no mute. */
 struct line {
     uint32_t type;
     const char *shortName, *name;
@@ -194,7 +197,7 @@ int mixerGetLineInfoA(int hmxobj, MIXERLINE *pmxl, uint32_t fdwInfo)
     pmxl->dwUser = 0;
     pmxl->cChannels = 1;
     pmxl->cConnections = i == SPEAKERS ? NLINES - NDESTS : 0;
-    pmxl->cControls = 2;
+    pmxl->cControls = lines[i].type == MIXERLINE_COMPONENTTYPE_SRC_ANALOG ? 1 : 2;
     copy_name(pmxl->szShortName, sizeof pmxl->szShortName, lines[i].shortName);
     copy_name(pmxl->szName, sizeof pmxl->szName, lines[i].name);
     pmxl->dwType = lines[i].type == MIXERLINE_COMPONENTTYPE_SRC_WAVEOUT ? MIXERLINE_TARGETTYPE_WAVEOUT
@@ -224,7 +227,7 @@ int mixerGetLineControlsA(int hmxobj, MIXERLINECONTROLS *pmxlc, uint32_t fdwCont
         return MIXERR_INVALLINE;
     if (pmxlc->dwControl == MIXERCONTROL_CONTROLTYPE_VOLUME)
         c = 0;
-    else if (pmxlc->dwControl == MIXERCONTROL_CONTROLTYPE_MUTE)
+    else if (pmxlc->dwControl == MIXERCONTROL_CONTROLTYPE_MUTE && lines[i].type != MIXERLINE_COMPONENTTYPE_SRC_ANALOG)
         c = 1;
     else
         return MIXERR_INVALCONTROL;

@@ -22,6 +22,28 @@ Public Class StartTests
         Assert.Equal(65535, PRISAREN.PRISAREN_MAIN.NNGG(4).Gain)
         Assert.True(PRISAREN.My.MyProject.Forms.MixerControl.IsOutLineMute(0, PRISAREN.MixerControl.MIXERLINE_COMPONENTTYPE_SRC_MICROPHONE))
         Assert.False(PRISAREN.My.MyProject.Forms.MixerControl.IsOutLineMute(0, PRISAREN.MixerControl.MIXERLINE_COMPONENTTYPE_SRC_WAVEOUT))
+        ' The analog source has no mute control: muting it changes no other control, and no mute state is read for it.
+        Assert.Equal(65535, PRISAREN.My.MyProject.Forms.MixerControl.GetOutVolume(0, PRISAREN.MixerControl.MIXERLINE_COMPONENTTYPE_DST_UNDEFINED))
+        Assert.Equal(-1, PRISAREN.My.MyProject.Forms.MixerControl.GetOutAnyVolume(0, PRISAREN.MixerControl.MIXERLINE_COMPONENTTYPE_SRC_ANALOG, PRISAREN.MixerControl.MIXERCONTROL_CONTROLTYPE_MUTE))
+    End Sub
+
+    <Fact>
+    Public Sub Win7MixerRestoresTheSavedVolumesOfTheActiveEndpoints()
+        Dim Folder = StartPRISAREN(1)
+        Dim Mixer = PRISAREN.My.MyProject.Forms.Win7Mixer
+        Dim Endpoints = New CoreAudioApi.MMDeviceEnumerator().EnumerateAudioEndPoints(CoreAudioApi.EDataFlow.eAll, CoreAudioApi.EDeviceState.DEVICE_STATEMASK_ALL)
+        ' Two volumes saved while two endpoints were active; one is active now.
+        File.WriteAllLines(Path.Combine(Folder, "PSYCHOACOUSTICS", "Win7MixerVolume.txt"), {"-6", "-12"})
+        Assert.True(Mixer.SetWin7MixerForExperiment())
+        Assert.Equal(-6.0F, Endpoints(0).AudioEndpointVolume.MasterVolumeLevel)
+        ' The line in is plugged in again: both volumes are restored.
+        Endpoints(1).State = CoreAudioApi.EDeviceState.DEVICE_STATE_ACTIVE
+        Try
+            Assert.True(Mixer.SetWin7MixerForExperiment())
+            Assert.Equal({-6.0F, -12.0F}, {Endpoints(0).AudioEndpointVolume.MasterVolumeLevel, Endpoints(1).AudioEndpointVolume.MasterVolumeLevel})
+        Finally
+            Endpoints(1).State = CoreAudioApi.EDeviceState.DEVICE_STATE_UNPLUGGED
+        End Try
     End Sub
 
     <Theory>
