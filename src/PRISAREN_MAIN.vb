@@ -220,16 +220,16 @@ Public Class PRISAREN_MAIN
         ApplicationRootDirectory = Directory.GetCurrentDirectory()
 
         ' TempDirectory holds calib.txt, voltage.txt, Headphones.txt, Resolution.txt and
-        ' VOL_SLIDERS.TXT. It depends on the computer name and the current directory; other
-        ' machines use the shared public folder.
+        ' VOL_SLIDERS.TXT. It depends on the computer name and the current directory: under
+        ' C:\Users\Calrelin it is a developer's build folder, elsewhere the shared public folder.
         If My.Computer.Name.ToUpper = "LAPTOP64" Or My.Computer.Name.ToUpper = "LAP10" Then
-            If Strings.Left(IO.Directory.GetCurrentDirectory().ToUpper, 13) = "C:\USERS\CALRELIN" Then
+            If Strings.Left(IO.Directory.GetCurrentDirectory().ToUpper, 17) = "C:\USERS\CALRELIN" Then
                 TempDirectory = "C:\Users\Zenlenix\Documents\Visual Studio 2010\Projects\Psychoacoustics\PSYCHO\Psycho\bin\Debug"
             Else
                 TempDirectory = Environment.GetEnvironmentVariable("PUBLIC") & "\PSYCHOACOUSTICS"
             End If
         Else
-            If Strings.Right(IO.Directory.GetCurrentDirectory().ToUpper, 13) = "C:\USERS\CALRELIN" Then
+            If Strings.Left(IO.Directory.GetCurrentDirectory().ToUpper, 17) = "C:\USERS\CALRELIN" Then
                 TempDirectory = "C:\Users\Calrelin\Documents\Visual Studio 2010\Projects\PSYCHOACOUSTICS_LORRATO\Psychoacoustics\PSYCHOACOUSTICS\Psycho\bin\Debug"
             Else
                 TempDirectory = Environment.GetEnvironmentVariable("PUBLIC") & "\PSYCHOACOUSTICS"

@@ -15,7 +15,7 @@ Public Class SignalGeneration
     Dim SamplingRate As Double = PRISAREN_MAIN.SamplingRate
     Dim SignalDuration As Double = PRISAREN_MAIN.SignalDuration
     Dim SignalFrequency As Double = PRISAREN_MAIN.SignalFrequency
-    Dim SignalLevel As Double = PRISAREN_MAIN.SignalDuration
+    Dim SignalLevel As Double = PRISAREN_MAIN.SignalLevel
 
     Dim Ear As String = PRISAREN_MAIN.Ear
     Dim ApplicationRootDirectory = PRISAREN_MAIN.ApplicationRootDirectory ' This is the primary directory of the program

@@ -323,70 +323,80 @@ Partial Public Class Trial
             ' Assumes a four-character extension; the info file sits beside the wav under the same
             ' name.
             SignalINFFilename = SignalWAVFilename.Substring(0, SignalWAVFilename.Length - 4) + ".inf"
-            InfFile = My.Computer.FileSystem.ReadAllText(SignalINFFilename)
-            j = 0
+            Try
+                InfFile = My.Computer.FileSystem.ReadAllText(SignalINFFilename)
+                j = 0
 
-            ' Index(j) holds the position of the j-th space, counting from 1, so Index(0) is never
-            ' set. More than 150 spaces overflow the array, and any character above code 255 makes
-            ' Convert.ToByte throw.
-            For i = 0 To InfFile.Length - 1
-                If Convert.ToByte(InfFile(i)) = 32 Then
-                    j = j + 1
-                    Index(j) = i
+                ' Index(j) holds the position of the j-th space, counting from 1, so Index(0) is never
+                ' set. More than 150 spaces overflow the array, and any character above code 255 makes
+                ' Convert.ToByte throw.
+                For i = 0 To InfFile.Length - 1
+                    If Convert.ToByte(InfFile(i)) = 32 Then
+                        j = j + 1
+                        Index(j) = i
+                    End If
+                Next
+                ' Each field is the text after the N-th space, up to and including the next space. For
+                ' example, spaces at 40 and 45 give Substring(41, 5), four characters plus the
+                ' trailing space.
+                SignalFrequencyTextBox.Text = InfFile.Substring(Index(10) + 1, Index(11) - Index(10))
+                SignalDurationTextBox.Text = InfFile.Substring(Index(14) + 1, Index(15) - Index(14))
+                ISITextBox.Text = InfFile.Substring(Index(20) + 1, Index(21) - Index(20))
+                ' A different sampling rate only warns; the signal is still loaded.
+                If Convert.ToDouble(InfFile.Substring(Index(24) + 1, Index(25) - Index(24))) <> PRISAREN_MAIN.SamplingRate Then
+                    MsgBox("Sampling rate of the signal is not equal to " & PRISAREN_MAIN.SamplingRate & " Hz.", , "PRISAREN warning message")
                 End If
-            Next
-            ' Each field is the text after the N-th space, up to and including the next space. For
-            ' example, spaces at 40 and 45 give Substring(41, 5), four characters plus the
-            ' trailing space.
-            SignalFrequencyTextBox.Text = InfFile.Substring(Index(10) + 1, Index(11) - Index(10))
-            SignalDurationTextBox.Text = InfFile.Substring(Index(14) + 1, Index(15) - Index(14))
-            ISITextBox.Text = InfFile.Substring(Index(20) + 1, Index(21) - Index(20))
-            ' A different sampling rate only warns; the signal is still loaded.
-            If Convert.ToDouble(InfFile.Substring(Index(24) + 1, Index(25) - Index(24))) <> PRISAREN_MAIN.SamplingRate Then
-                MsgBox("Sampling rate of the signal is not equal to " & PRISAREN_MAIN.SamplingRate & " Hz.", , "PRISAREN warning message")
-            End If
 
-            ' Only the first character of the ear field counts. Anything other than l or L is
-            ' taken as the right ear.
-            Earren = InfFile.Substring(Index(27) + 1, 1)
+                ' Only the first character of the ear field counts. Anything other than l or L is
+                ' taken as the right ear.
+                Earren = InfFile.Substring(Index(27) + 1, 1)
 
-            SignalNameLabel.Text = SignalFileName
-
-            If Earren = "l" Or Earren = "L" Then
-                Earren = "L"
-            Else
-                Earren = "R"
-            End If
-
-            NoiseEarren = NoiseNameLabel.Text
-
-            If EarTextBox.Text = "" Then
-
-                EarTextBox.Text = Earren
-                ' Setting EarTextBox.Text runs EarTextBox_TextChanged, which blanks both file-name
-                ' labels, so the signal name and the noise name saved in NoiseEarren are put back
-                ' straight after.
                 SignalNameLabel.Text = SignalFileName
-                NoiseNameLabel.Text = NoiseEarren
 
-            Else
-
-                If EarTextBox.Text <> Earren Then
-
-                    MsgBox("The Test Ear that you have entered earlier is different than that specified in the signal." + vbCrLf + _
-                            "In the present version of the PRISAREN software it is not allowed.  Try again.", , _
-                            "PRISAREN warning message")
-
-                    ' Clearing EarTextBox.Text also runs EarTextBox_TextChanged, which blanks the
-                    ' noise name too.
-                    PRISAREN_MAIN.Ear = ""
-
-                    EarTextBox.Text = ""
-                    SignalWAVFilename = ""
-                    SignalNameLabel.Text = ""
+                If Earren = "l" Or Earren = "L" Then
+                    Earren = "L"
+                Else
+                    Earren = "R"
                 End If
 
-            End If
+                NoiseEarren = NoiseNameLabel.Text
+
+                If EarTextBox.Text = "" Then
+
+                    EarTextBox.Text = Earren
+                    ' Setting EarTextBox.Text runs EarTextBox_TextChanged, which blanks both file-name
+                    ' labels, so the signal name and the noise name saved in NoiseEarren are put back
+                    ' straight after.
+                    SignalNameLabel.Text = SignalFileName
+                    NoiseNameLabel.Text = NoiseEarren
+
+                Else
+
+                    If EarTextBox.Text <> Earren Then
+
+                        MsgBox("The Test Ear that you have entered earlier is different than that specified in the signal." + vbCrLf + _
+                                "In the present version of the PRISAREN software it is not allowed.  Try again.", , _
+                                "PRISAREN warning message")
+
+                        ' Clearing EarTextBox.Text also runs EarTextBox_TextChanged, which blanks the
+                        ' noise name too. The rejected signal's values are cleared with its name.
+                        PRISAREN_MAIN.Ear = ""
+
+                        EarTextBox.Text = ""
+                        SignalWAVFilename = ""
+                        SignalNameLabel.Text = ""
+                        SignalFrequencyTextBox.Text = ""
+                        SignalDurationTextBox.Text = ""
+                        ISITextBox.Text = ""
+                    End If
+
+                End If
+            Catch
+                ' No info file beside the wav, or one with fewer fields, cannot be read: the signal
+                ' is not loaded.
+                MsgBox("The info file " + Path.GetFileName(SignalINFFilename) + " is missing or incomplete.", , "PRISAREN warning message")
+                SignalNameLabel.Text = ""
+            End Try
 
         End If
 
@@ -417,58 +427,43 @@ Partial Public Class Trial
             NoiseFilename = LoadNoise.SafeFileName()
             NoiseWAVFilename = LoadNoise.FileName
             NoiseINFFilename = NoiseWAVFilename.Substring(0, NoiseWAVFilename.Length - 4) + ".inf"
-            InfFile = My.Computer.FileSystem.ReadAllText(NoiseINFFilename)
-            j = 0
+            Try
+                InfFile = My.Computer.FileSystem.ReadAllText(NoiseINFFilename)
+                j = 0
 
-            For i = 0 To InfFile.Length - 1
+                For i = 0 To InfFile.Length - 1
 
-                If Convert.ToByte(InfFile(i)) = 32 Then
-                    j = j + 1
-                    Index(j) = i
+                    If Convert.ToByte(InfFile(i)) = 32 Then
+                        j = j + 1
+                        Index(j) = i
+                    End If
+                Next
+
+                LowestMaskerFrequencyTextBox.Text = InfFile.Substring(Index(12) + 1, Index(13) - Index(12))
+                HighestMaskerFrequencyTextBox.Text = InfFile.Substring(Index(21) + 1, Index(22) - Index(21))
+                BandwidthTextBox.Text = InfFile.Substring(Index(28) + 1, Index(29) - Index(28))
+                If Convert.ToDouble(InfFile.Substring(Index(32) + 1, Index(33) - Index(32))) <> PRISAREN_MAIN.SamplingRate Then
+                    MsgBox("Sampling rate of the noise is not equal to " & PRISAREN_MAIN.SamplingRate & " Hz.", , "PRISAREN warning message")
                 End If
-            Next
+                NoiseDurationTextBox.Text = InfFile.Substring(Index(36) + 1, Index(37) - Index(36))
 
-            LowestMaskerFrequencyTextBox.Text = InfFile.Substring(Index(12) + 1, Index(13) - Index(12))
-            HighestMaskerFrequencyTextBox.Text = InfFile.Substring(Index(21) + 1, Index(22) - Index(21))
-            BandwidthTextBox.Text = InfFile.Substring(Index(28) + 1, Index(29) - Index(28))
-            If Convert.ToDouble(InfFile.Substring(Index(32) + 1, Index(33) - Index(32))) <> PRISAREN_MAIN.SamplingRate Then
-                MsgBox("Sampling rate of the noise is not equal to " & PRISAREN_MAIN.SamplingRate & " Hz.", , "PRISAREN warning message")
-            End If
-            NoiseDurationTextBox.Text = InfFile.Substring(Index(36) + 1, Index(37) - Index(36))
+                ' The info file gives the direction as Upward or Downward; only U or D selects one. Any
+                ' other letter leaves the combo box as it was.
+                If InfFile.Substring(Index(42) + 1, 1) = "U" Then SweepDirectionComboBox.Text = SweepDirectionComboBox.Items(0)
+                If InfFile.Substring(Index(42) + 1, 1) = "D" Then SweepDirectionComboBox.Text = SweepDirectionComboBox.Items(1)
 
-            ' The info file gives the direction as Upward or Downward; only U or D selects one. Any
-            ' other letter leaves the combo box as it was.
-            If InfFile.Substring(Index(42) + 1, 1) = "U" Then SweepDirectionComboBox.Text = SweepDirectionComboBox.Items(0)
-            If InfFile.Substring(Index(42) + 1, 1) = "D" Then SweepDirectionComboBox.Text = SweepDirectionComboBox.Items(1)
+                NoiseNameLabel.Text = NoiseFilename
 
-            NoiseNameLabel.Text = NoiseFilename
-
-            ' The ear check is skipped while either ear is still empty.
-            If EarTextBox.Text = "" Or PRISAREN_MAIN.Ear = "" Then
-            Else
-                ' The comparison is case-sensitive against the stored ear, which
-                ' EarTextBox_TextChanged keeps uppercase. A lowercase ear letter in the info file
-                ' therefore fails.
-                If EarTextBox.Text <> InfFile.Substring(Index(44) + 1, 1) Or PRISAREN_MAIN.Ear <> InfFile.Substring(Index(44) + 1, 1) Then
-                    MsgBox("In the present version of the PRISAREN software the signal and the noise" + vbCrLf + _
-                            "must be played to the same ear. Correct your input and try again", , _
-                            "PRISAREN warning message")
-
-                    NoiseNameLabel.Text = "                                 "
-
-                    LowestMaskerFrequencyTextBox.Text = ""
-                    HighestMaskerFrequencyTextBox.Text = ""
-                    BandwidthTextBox.Text = ""
-                    NoiseDurationTextBox.Text = ""
-                    SweepDirectionComboBox.Text = ""
-                    If result = MsgBoxResult.No Then
-                        MsgBox("Make your choice once more.", , _
-                         "PRISAREN warning message")
-
-                        SignalNameLabel.Text = "                                 "
-                        SignalFrequencyTextBox.Text = ""
-                        SignalDurationTextBox.Text = ""
-                        ISITextBox.Text = ""
+                ' The ear check is skipped while either ear is still empty.
+                If EarTextBox.Text = "" Or PRISAREN_MAIN.Ear = "" Then
+                Else
+                    ' The comparison is case-sensitive against the stored ear, which
+                    ' EarTextBox_TextChanged keeps uppercase. A lowercase ear letter in the info file
+                    ' therefore fails.
+                    If EarTextBox.Text <> InfFile.Substring(Index(44) + 1, 1) Or PRISAREN_MAIN.Ear <> InfFile.Substring(Index(44) + 1, 1) Then
+                        MsgBox("In the present version of the PRISAREN software the signal and the noise" + vbCrLf + _
+                                "must be played to the same ear. Correct your input and try again", , _
+                                "PRISAREN warning message")
 
                         NoiseNameLabel.Text = "                                 "
 
@@ -477,9 +472,30 @@ Partial Public Class Trial
                         BandwidthTextBox.Text = ""
                         NoiseDurationTextBox.Text = ""
                         SweepDirectionComboBox.Text = ""
+                        If result = MsgBoxResult.No Then
+                            MsgBox("Make your choice once more.", , _
+                             "PRISAREN warning message")
+
+                            SignalNameLabel.Text = "                                 "
+                            SignalFrequencyTextBox.Text = ""
+                            SignalDurationTextBox.Text = ""
+                            ISITextBox.Text = ""
+
+                            NoiseNameLabel.Text = "                                 "
+
+                            LowestMaskerFrequencyTextBox.Text = ""
+                            HighestMaskerFrequencyTextBox.Text = ""
+                            BandwidthTextBox.Text = ""
+                            NoiseDurationTextBox.Text = ""
+                            SweepDirectionComboBox.Text = ""
+                        End If
                     End If
                 End If
-            End If
+            Catch
+                ' As in the signal loader: the noise is not loaded.
+                MsgBox("The info file " + Path.GetFileName(NoiseINFFilename) + " is missing or incomplete.", , "PRISAREN warning message")
+                NoiseNameLabel.Text = ""
+            End Try
         End If
 
         ' Restores the root directory as current after the file dialog, as the signal loader does.
@@ -510,9 +526,10 @@ Partial Public Class Trial
                    Convert.ToInt16(s(i)) <> 32 Then
                     MsgBox(s(i) & "  -  invalid character in the name", , "FRD_TH warning message")
 
-                    ' Drops the last character on the assumption that the bad one was just typed.
-                    ' Setting Text runs this handler again, so the shorter name is checked anew.
-                    SubjectTextBox.Text = s.Substring(0, s.Length - 1)
+                    ' Drops the bad character. Setting Text runs this handler again, so the shorter
+                    ' name is checked anew there, and this pass stops.
+                    SubjectTextBox.Text = s.Remove(i, 1)
+                    Exit For
 
                 Else
 

@@ -76,11 +76,12 @@ Partial Public Class Trial
                 My.Forms.PRISAREN_MAIN.CentreFDirection = False
             End If
 
-            ' Any zero or empty required value fails. The low-pass level must lie in
+            ' Any zero or empty required value fails; a subject name of spaces only counts as
+            ' empty, as it cannot name the subject's folder. The low-pass level must lie in
             ' MaxlevelForNoise-90 to MaxlevelForNoise-1; with MaxlevelForNoise = 100 that is 10 to
             ' 99. The signal level must lie in MinLevelForSine to MaxlevelForSine. The low-pass
             ' checks run even when no low-pass noise is selected.
-            If My.Forms.PRISAREN_MAIN.HeadphonesEmits = 0 Or My.Forms.PRISAREN_MAIN.Voltage = 0 Or PRISAREN_MAIN.MeasuredVoltage = 0 Or My.Forms.PRISAREN_MAIN.Subject = "" Or PRISAREN_MAIN.Ear = "" Or My.Forms.PRISAREN_MAIN.SignalFrequency = 0 Or My.Forms.PRISAREN_MAIN.SignalDuration = 0 Or My.Forms.PRISAREN_MAIN.isi = 0 Or My.Forms.PRISAREN_MAIN.LFrequency = 0 Or My.Forms.PRISAREN_MAIN.HFrequency = 0 Or My.Forms.PRISAREN_MAIN.NoiseDuration = 0 Or My.Forms.PRISAREN_MAIN.Bandwidth = 0 Or My.Forms.PRISAREN_MAIN.NoiseRate = 0 Or My.Forms.PRISAREN_MAIN.LBNCutOffFrequency = 0 Or My.Forms.PRISAREN_MAIN.LBNTotalLevel < (My.Forms.PRISAREN_MAIN.MaxlevelForNoise - 90) Or My.Forms.PRISAREN_MAIN.LBNTotalLevel > My.Forms.PRISAREN_MAIN.MaxlevelForNoise - 1 Or PRISAREN_MAIN.SignalLevel > My.Forms.PRISAREN_MAIN.MaxlevelForSine Or PRISAREN_MAIN.SignalLevel < My.Forms.PRISAREN_MAIN.MinLevelForSine Then
+            If My.Forms.PRISAREN_MAIN.HeadphonesEmits = 0 Or My.Forms.PRISAREN_MAIN.Voltage = 0 Or PRISAREN_MAIN.MeasuredVoltage = 0 Or My.Forms.PRISAREN_MAIN.Subject.Trim() = "" Or PRISAREN_MAIN.Ear = "" Or My.Forms.PRISAREN_MAIN.SignalFrequency = 0 Or My.Forms.PRISAREN_MAIN.SignalDuration = 0 Or My.Forms.PRISAREN_MAIN.isi = 0 Or My.Forms.PRISAREN_MAIN.LFrequency = 0 Or My.Forms.PRISAREN_MAIN.HFrequency = 0 Or My.Forms.PRISAREN_MAIN.NoiseDuration = 0 Or My.Forms.PRISAREN_MAIN.Bandwidth = 0 Or My.Forms.PRISAREN_MAIN.NoiseRate = 0 Or My.Forms.PRISAREN_MAIN.LBNCutOffFrequency = 0 Or My.Forms.PRISAREN_MAIN.LBNTotalLevel < (My.Forms.PRISAREN_MAIN.MaxlevelForNoise - 90) Or My.Forms.PRISAREN_MAIN.LBNTotalLevel > My.Forms.PRISAREN_MAIN.MaxlevelForNoise - 1 Or PRISAREN_MAIN.SignalLevel > My.Forms.PRISAREN_MAIN.MaxlevelForSine Or PRISAREN_MAIN.SignalLevel < My.Forms.PRISAREN_MAIN.MinLevelForSine Then
                 Convert.ToDouble("")
             End If
             ' The order of the centre frequencies is fixed. The sweep direction comes only from

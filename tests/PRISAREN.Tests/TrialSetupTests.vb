@@ -190,14 +190,16 @@ Public Class TrialSetupTests
 
     <Theory>
     <InlineData(0, "", "Update your input data !")>
+    <InlineData(0, "   ", "Update your input data !")>
     <InlineData(1, "800", "The lowest centre frequency in the noise must not be higher than the highest one !" & vbCrLf & "Use Downward in Sweep direction field instead.")>
     <InlineData(1, "50", "It is impossible to generate a band of noise at a centre frequency of 50 Hz" & vbCrLf & "with a bandwidth of 100 Hz. Correct your input data.")>
     <InlineData(2, "23950", "The frequency of the highest component in the noise exeeds the Nyquist frequency." & vbCrLf & "Correct your input data and try again.")>
     Public Sub ValidationNamesWhatIsWrong(ByVal Field As Integer, ByVal Text As String, ByVal Message As String)
         StartWithExample("PRISAREN/Example/Example.in")
         Dim T = TrialForm
-        ' An empty subject; a lowest centre frequency above the highest; a band reaching 0 Hz
-        ' (50 - 100 / 2); a band reaching Nyquist (23950 + 100 / 2 = 48000 / 2).
+        ' An empty subject, or one of spaces only (no folder can bear that name); a lowest centre
+        ' frequency above the highest; a band reaching 0 Hz (50 - 100 / 2); a band reaching Nyquist
+        ' (23950 + 100 / 2 = 48000 / 2).
         Dim Box As TextBox = {T.SubjectTextBox, T.LowestMaskerFrequencyTextBox, T.HighestMaskerFrequencyTextBox}(Field)
         Box.Text = Text
         Dim Valid As Boolean = True
