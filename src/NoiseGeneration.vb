@@ -92,10 +92,10 @@ Public Class NoiseGeneration
         Dim Nyquist As Integer, LowCut As Double, HighCut As Double, Frequency As Integer
         Dim LowCutCycles As Integer, HighCutCycles As Integer
         Dim Amplitudes() As Double, Wxy() As Double, VTempx() As Double, VTempy() As Double, X() As Double, Y() As Double, Y0() As Double
-        ' Frequency = 2^(exponent/2). For 4096 samples the exponent is 12 and Frequency is 64. An
-        ' odd exponent such as 11 gives 2^5.5 ≈ 45, and then 2*Frequency is not a power of two as
-        ' fft requires.
-        Dim VINTEXPO As Integer = Int(Log2(NumberOfOutputSamples)) : Frequency = Math.Pow(2, (VINTEXPO / 2))
+        ' Frequency = 2^(exponent\2), with integer division. For 4096 samples the exponent is 12 and
+        ' Frequency is 64; an odd exponent such as 11 (2048 samples) gives 2^5 = 32, so 2*Frequency
+        ' stays a power of two as fft requires.
+        Dim VINTEXPO As Integer = Int(Log2(NumberOfOutputSamples)) : Frequency = Math.Pow(2, (VINTEXPO \ 2))
         Nyquist = SamplingRate * 0.5 : LowCut = CentreFrequency - (0.5 * Bandwidth) : HighCut = CentreFrequency + (0.5 * Bandwidth)
         ReDim Amplitudes(0 To Frequency), X(0 To Frequency), Wxy(0 To Frequency), Y(0 To Frequency)
         ' Integer assignment rounds. At 44100 Hz with Frequency = 64, a 1000 Hz centre with a 100
@@ -786,10 +786,13 @@ Public Class NoiseGeneration
                 NoiseName = "SwNoise_" & Convert.ToString(LFrequency) & "_Hz_" & Convert.ToString(HFrequency) & "_Hz_Band=" & Convert.ToString(Bandwidth) & "_Hz_SR=" & Convert.ToString(SamplingRate) & "_Hz_Dur=" & Convert.ToString(NoiseDuration) & "s_" & FDirectionName & "_Ear=" & PRISAREN_MAIN.Ear & "_" & Convert.ToString(PRISAREN.PRISAREN_MAIN.SoundCardResolution) & "B.wav"
             End If
             System.IO.Directory.SetCurrentDirectory(ApplicationRootDirectory)
-            ' Here the swept name is only written for equal frequencies, into PrevNoise.
-            If (HFrequency = LFrequency) Then
-                If Not System.IO.Directory.Exists("PrevNoise") Then : System.IO.Directory.CreateDirectory("PrevNoise") : End If
-                System.IO.Directory.SetCurrentDirectory("PrevNoise")
+            ' Equal frequencies are written into PrevNoise, and a sweep into Destination when that
+            ' is Noise (halas). The low-pass and TEN makers pass their own folders and write no
+            ' swept-noise file.
+            If (HFrequency = LFrequency) Or Destination = "Noise" Then
+                If (HFrequency = LFrequency) Then Destination = "PrevNoise"
+                If Not System.IO.Directory.Exists(Destination) Then : System.IO.Directory.CreateDirectory(Destination) : End If
+                System.IO.Directory.SetCurrentDirectory(Destination)
                 If PRISAREN.PRISAREN_MAIN.SoundCardResolution = 16 Then SaveSignalToWaveFile(Noise, Noise, NoiseName, SamplingRate)
                 If PRISAREN.PRISAREN_MAIN.SoundCardResolution = 24 Then : Dim Saver As New OlFun : Saver.SaveSignalTo24BIT_WaveFile(Noise, Noise, NoiseName, SamplingRate) : End If
             End If
@@ -857,11 +860,12 @@ Public Class NoiseGeneration
                         Next
                     End If
                 End If
-                writer1.Close()
-                filew.Close()
             Catch
                 MsgBox("Level you requested cannot be acheived without increasing" & vbCrLf _
                 & "the maximum output voltage from your system", , "PRISAREN warning message")
+            Finally
+                writer1.Close()
+                filew.Close()
             End Try
 
         End With
@@ -1198,9 +1202,9 @@ Public Class NoiseGeneration
         LCV = 0
         While TotalNumberOfSplicements > 0
 
-            ' Each chunk is a full BekNoise run of Len/SamplingRate seconds (65536/44100 ≈ 1.49
-            ' s). Each run shows this form, drives the progress bar and sets ZZZ.
-            ShortTENNoise = BekNoise(SamplingRate, LFrequency, HFrequency, (Len / SamplingRate), Bandwidth, CentreFDirection)
+            ' Each chunk is a full BekNoise_TEN run of Len/SamplingRate seconds (65536/44100 ≈
+            ' 1.49 s). Each run shows this form, drives the progress bar and sets ZZZ.
+            ShortTENNoise = BekNoise_TEN(SamplingRate, LFrequency, HFrequency, (Len / SamplingRate), Bandwidth, CentreFDirection)
             Console.WriteLine(OlFun.RMS(ShortTENNoise))
             ShortTENNoiseOut = OlFun.Hanning(SamplingRate, ShortTENNoise, 2000)
 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' The first commit's code that the measurement rests on: the transform behind every noise, the wave
-''' file writer and where the tone sits in its burst.
+''' The first commit's code that the measurement rests on: the transform behind every noise, the noise
+''' makers, the wave file writer and where the tone sits in its burst.
 ''' </summary>
 Public Class GenerationTests
 
@@ -13,6 +13,41 @@ Public Class GenerationTests
         Assert.Equal({0.0, 10, 0, -2, -2, -2, 0, -2, 2}, Forward.Select(Function(v) Math.Round(v, 9)).ToArray())
         Dim Backward = Noise.fft({0, 1, 0, 2, 0, 3, 0, 4, 0}, 4, -1)
         Assert.Equal({0.0, 10, 0, -2, 2, -2, 0, -2, -2}, Backward.Select(Function(v) Math.Round(v, 9)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub BonOf2048SamplesIsARealSignalFromA64PointTransform()
+        ' 2048 samples: exponent 11, Frequency 2^5 = 32 and a 64-point inverse transform (0..128). The
+        ' band's bins (5000 to 7000 Hz) are mirrored with negated phases, so every imaginary part is 0.
+        Dim Y = New PRISAREN.NoiseGeneration().BON(48000, 6000, 2000, 2048)
+        Assert.Equal(129, Y.Length)
+        Assert.True(Enumerable.Range(1, 64).All(Function(k) Math.Abs(Y(2 * k)) < 0.000000001))
+    End Sub
+
+    <Fact>
+    Public Sub LongDurationTENNoiseHasTheTENSpectrum()
+        ' The TEN from 10 Hz to 11 kHz has 12 % of its power between 450 and 1050 Hz, a band swept
+        ' from 500 to 1000 Hz (100 Hz wide) nearly all of it. The share is read from the first 32768
+        ' samples' transform (bins of 48000/32768 Hz).
+        Dim Noise As New PRISAREN.NoiseGeneration()
+        Dim TEN As Double() = Noise.GenerateLongDurationTENNoise(48000, 500, 1000, 1, 100, True)
+        Dim Data(2 * 32768) As Double
+        For i = 1 To 32768
+            Data(2 * i - 1) = TEN(i)
+        Next
+        Data = Noise.fft(Data, 32768, 1)
+        Dim Power = Enumerable.Range(1, 16383).Select(Function(k) Data(2 * k + 1) ^ 2 + Data(2 * k + 2) ^ 2).ToArray()
+        Dim Share = Power.Skip(307 - 1).Take(717 - 307 + 1).Sum() / Power.Sum()
+        Assert.InRange(Share, 0.05, 0.25)
+    End Sub
+
+    <Fact>
+    Public Sub HalasSavesASweepBesideItsInfoFile()
+        Dim Folder = StartPRISAREN(1)
+        PRISAREN.PRISAREN_MAIN.Ear = "L"
+        Call New PRISAREN.NoiseGeneration().halas(48000, 500, 1000, 1, 100, True)
+        Dim Info = Directory.GetFiles(Path.Combine(Folder, "PRISAREN/Noise"), "SwNoise_*.inf").Single()
+        Assert.True(File.Exists(Info.Substring(0, Info.Length - 4) + ".wav"), Info)
     End Sub
 
     <Theory>
