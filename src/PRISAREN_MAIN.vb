@@ -579,6 +579,7 @@ Public Class PRISAREN_MAIN
             SoundCardResolution = 24
             ' >> crating a resolution file called "resolution.txt" which is 24 bits formated
             System.IO.File.WriteAllLines(TempDirectory + "\Resolution.txt", Resolution)
+            SoundBuffer.Dispose()
         Catch ex As Exception 'the 24 bit file cannot be played by PRISAREN 
             Dim Resolution(1) As String
             Resolution(0) = "16"
@@ -587,6 +588,7 @@ Public Class PRISAREN_MAIN
             System.IO.File.WriteAllLines(TempDirectory + "\Resolution.txt", Resolution)
 
         End Try
+        SoundCardDevice.Dispose()
     End Sub
     ''' <summary>
     ''' Returns True when exactly one output device is present, or on XP/2000 when there are

@@ -244,11 +244,19 @@ Public Class ResponseBox
                 End Select
 
                 ' A value of 0 or more means the wanted level is at or above full output, and
-                ' DirectSound volume cannot go above 0.
+                ' DirectSound volume cannot go above 0. Nothing has played yet: the run ends here,
+                ' as after too few reversals, and the next run is a normal measurement.
                 If VolumeAddSigs >= 0 Then
                     MsgBox("The level of the added signal is too high")
                     Me.Hide()
                     Trial.Show()
+                    ClearSignalBuffers()
+                    PRISAREN_MAIN.PreviewMode = False
+                    PRISAREN_MAIN.SettingsToolStripMenuItem.Enabled = True
+                    PRISAREN_MAIN.ThresholdToolStripMenuItem.Enabled = True
+                    PRISAREN_MAIN.NewTrialToolStripMenuItem.Enabled = True
+                    PRISAREN_MAIN.ReadOutFileToolStripMenuItem.Enabled = True
+                    Exit Sub
                 End If
 
             End If
@@ -498,9 +506,9 @@ Public Class ResponseBox
 
                     NoiseBuffer.GetCurrentPosition(First_A_L_Value, Second_A_L_Voltage_Value)
                     ' The noise plays once, and the loop runs only while it is playing.
-                    ' Stopping it within 1000 bytes of the end ends the loop. The looping tone
-                    ' has to be stopped with it.
-                    If First_A_L_Value + 1000 > BufferDescN.BufferBytes Then
+                    ' Stopping it within 1000 bytes of the end of the buffer (its size in Caps) ends
+                    ' the loop. The looping tone has to be stopped with it.
+                    If First_A_L_Value + 1000 > NoiseBuffer.Caps.BufferBytes Then
                         NoiseBuffer.Stop()
                         SignalBuffer.Stop()
                     End If
@@ -517,6 +525,7 @@ Public Class ResponseBox
                 If PRISAREN_MAIN.LowPassNoisePresent Then LPNoiseBuffer.Stop()
                 If PRISAREN_MAIN.TENSPLNoisePresent Then TENSPLNoiseBuffer.Stop()
                 If PRISAREN_MAIN.AdditionalSignalsPresent Then AddSigsBuffer.Stop()
+                ClearSignalBuffers()
 
                 ' As after Stop, the next run is a normal measurement.
                 PRISAREN_MAIN.PreviewMode = False
@@ -534,6 +543,7 @@ Public Class ResponseBox
 
                     If PRISAREN_MAIN.LowPassNoisePresent Then
                         LPNoiseBuffer.Stop()
+                        LPNoiseBuffer.Dispose()
                         LPNoiseBuffer = Nothing
                     End If
 
@@ -544,6 +554,7 @@ Public Class ResponseBox
                     If PRISAREN_MAIN.AdditionalSignalsPresent Then
                         AddSigsBuffer.Stop()
                     End If
+                    ClearSignalBuffers()
 
                     ' With fewer than ten stored points nothing is saved, and the menus are
                     ' enabled again for a new try.
@@ -597,7 +608,7 @@ Public Class ResponseBox
                     End If
                 Else
                     ' After a stop, the results were already handled in StopButton_Click, so
-                    ' only the buffers are released here.
+                    ' only the buffers and the device are released here.
                     ClearSignalBuffers()
                 End If
             End If
@@ -841,8 +852,9 @@ Public Class ResponseBox
 
 
     ''' <summary>
-    ''' NoiseBuffer and SignalBuffer are disposed without a Nothing check, so this must run only
-    ''' after StartButton_Click has created them.
+    ''' Releases the buffers and the sound device of a run. NoiseBuffer, SignalBuffer and
+    ''' SoundDevice are disposed without a Nothing check, so this must run only after
+    ''' StartButton_Click has created them.
     ''' </summary>
     Public Sub ClearSignalBuffers()
 
@@ -851,6 +863,7 @@ Public Class ResponseBox
         If Not LPNoiseBuffer Is Nothing Then LPNoiseBuffer.Dispose()
         If Not TENSPLNoiseBuffer Is Nothing Then TENSPLNoiseBuffer.Dispose()
         If Not AddSigsBuffer Is Nothing Then AddSigsBuffer.Dispose()
+        SoundDevice.Dispose()
 
     End Sub
 

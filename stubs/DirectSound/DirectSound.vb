@@ -53,7 +53,11 @@ Namespace Microsoft.DirectX.DirectSound
     End Class
 
     Public Class Device
+        Implements IDisposable
         Public Sub SetCooperativeLevel(ByVal owner As IntPtr, ByVal level As CooperativeLevel)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 
@@ -62,7 +66,6 @@ Namespace Microsoft.DirectX.DirectSound
         Public ControlPositionNotify As Boolean
         Public ControlVolume As Boolean
         Public CanGetCurrentPosition As Boolean
-        Public BufferBytes As Integer
 
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
@@ -105,7 +108,6 @@ Namespace Microsoft.DirectX.DirectSound
                     End If
                 Loop
             End Using
-            description.BufferBytes = DataBytes
         End Sub
 
         Private Function Position() As Long
@@ -126,6 +128,13 @@ Namespace Microsoft.DirectX.DirectSound
             Set(ByVal value As Integer)
                 VolumeValue = value
             End Set
+        End Property
+
+        ''' <summary>The size of the buffer: the file's sound data, in bytes.</summary>
+        Public ReadOnly Property Caps As BufferCaps
+            Get
+                Return New BufferCaps With {.BufferBytes = DataBytes}
+            End Get
         End Property
 
         Public ReadOnly Property Status As BufferStatus

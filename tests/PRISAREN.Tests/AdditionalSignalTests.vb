@@ -159,12 +159,14 @@ Public Class AdditionalSignalTests
     End Sub
 
     <Theory>
-    <InlineData("Band of Noise", "500 2000 50")>
-    <InlineData("Pink Noise (band)", "500 2000 45")>
-    <InlineData("FM Tone", "1000 60 4 0.5")>
-    Public Sub ResponseBoxPlaysTheAddedSignalAtItsLevel(ByVal Kind As String, ByVal Values As String)
+    <InlineData("Band of Noise", "500 2000 50", "")>
+    <InlineData("Pink Noise (band)", "500 2000 45", "")>
+    <InlineData("FM Tone", "1000 60 4 0.5", "")>
+    <InlineData("Tone", "1000 100", "The level of the added signal is too high")>
+    Public Sub ResponseBoxPlaysTheAddedSignalAtItsLevel(ByVal Kind As String, ByVal Values As String, ByVal Warning As String)
         ' As Start does: the choice is checked and the signal made for the run (1 s); then a preview
-        ' run of a silent 0.3 s noise and a 20 ms tone plays it.
+        ' run of a silent 0.3 s noise and a 20 ms tone plays it. A tone at the full output of 100 dB
+        ' SPL leaves no attenuation: the run ends at the warning and the signal is never raised.
         Dim Folder = StartPRISAREN(1)
         Dim T = TrialForm
         T.WicherCheckBox.Checked = True
@@ -182,8 +184,12 @@ Public Class AdditionalSignalTests
         Writer.SaveSignalToWaveFile(New Double(960) {}, Nothing, Path.Combine(Folder, "s.wav"), 48000)
         Main.PreviewMode = True
         Dim Box As New ResponseBox With {.NF = Path.Combine(Folder, "n.wav"), .SF = Path.Combine(Folder, "s.wav")}
-        Assert.Empty(AnswerMessageBoxes(Sub() Box.StartButton_Click(Nothing, EventArgs.Empty)))
+        Assert.Equal(If(Warning = "", {}, {Warning}), AnswerMessageBoxes(Sub() Box.StartButton_Click(Nothing, EventArgs.Empty)).ToArray())
         Main.PreviewMode = False
+        If Warning <> "" Then
+            Assert.Equal(-10000, Box.AddSigsBuffer.Volume)
+            Return
+        End If
         ' What plays: the level of a full-scale sine, plus the file's RMS re that sine, plus the attenuation.
         Dim Added = ReadAddedSignal(Folder, Main.SoundCardResolution).Max(Function(c) OlFun.RMS(c))
         Dim Played = 20 * Math.Log10(PRISAREN_MAIN.MeasuredVoltage / PRISAREN_MAIN.UZero) + 20 * Math.Log10(Added / 0.707) + Box.AddSigsBuffer.Volume / 100
