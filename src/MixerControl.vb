@@ -425,7 +425,7 @@ Public Class MixerControl
         rc = mixerGetLineInfoA(hmixer, mxl, MIXER_GETLINEINFOF_COMPONENTTYPE)
 
         ' No error?
-        If rc = 0 Then
+        If rc = MMSYSERR_NOERROR Then
             ' Obtain a line control.
             Dim cbmxctrlX As Integer = 152
             Dim cbmxctrl As Integer = System.Runtime.InteropServices.Marshal.SizeOf(GetType(MIXERCONTROL))
@@ -446,7 +446,7 @@ Public Class MixerControl
             mxc.cbStruct = cbmxctrlX
 
             rc = mixerGetLineControlsA(hmixer, mxlc, MIXER_GETLINECONTROLSF_ONEBYTYPE)
-            If rc = 0 Then
+            If rc = MMSYSERR_NOERROR Then
                 GetVolumeControl = True
                 ' PtrToStructure copies the control out of the unmanaged buffer. If the query
                 ' failed, mxc keeps the empty value set at the start and the result is False.
@@ -469,10 +469,10 @@ Public Class MixerControl
             mxcd.cbDetails = cbDetails
             ' The value is queried only for a control that was found, and reported only when the
             ' query succeeds.
-            If rc = 0 Then rc = mixerGetControlDetailsA(hmixer, mxcd, MIXER_GETCONTROLDETAILSF_VALUE)
+            If rc = MMSYSERR_NOERROR Then rc = mixerGetControlDetailsA(hmixer, mxcd, MIXER_GETCONTROLDETAILSF_VALUE)
             ' With one channel the driver writes a single DWORD, and that becomes the reported
             ' value.
-            If rc = 0 Then
+            If rc = MMSYSERR_NOERROR Then
                 mxcdU = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(mxcd.paDetails, GetType(MIXERCONTROLDETAILS_UNSIGNED)), MIXERCONTROLDETAILS_UNSIGNED)
                 vCurrentVol = mxcdU.dwValue
             End If
@@ -509,10 +509,9 @@ Public Class MixerControl
         ' nothing to release.
         System.Runtime.InteropServices.Marshal.StructureToPtr(mxcd_u, mxcd.paDetails, False)
 
-        ' Flag 0 is MIXER_SETCONTROLDETAILSF_VALUE.
-        rc = mixerSetControlDetails(hmixer, mxcd, 0)
+        rc = mixerSetControlDetails(hmixer, mxcd, MIXER_SETCONTROLDETAILSF_VALUE)
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(mxcd.paDetails)
-        If rc = 0 Then
+        If rc = MMSYSERR_NOERROR Then
             SetVolumeControl = True
         Else
             SetVolumeControl = False
@@ -713,7 +712,7 @@ Public Class MixerControl
 
         Boolean1 = False
 
-        rc = mixerOpen(hMixer, 0, 0, 0, 0)
+        rc = mixerOpen(hMixer, 0, 0, 0, MIXER_OBJECTF_MIXER)
         If rc <> MMSYSERR_NOERROR Then
             Exit Function
         Else
@@ -747,7 +746,7 @@ Public Class MixerControl
 
         Boolean1 = False
 
-        rc = mixerOpen(hMixer, 0, 0, 0, 0)
+        rc = mixerOpen(hMixer, 0, 0, 0, MIXER_OBJECTF_MIXER)
         If rc <> MMSYSERR_NOERROR Then
             Exit Function
         Else

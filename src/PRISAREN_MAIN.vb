@@ -647,9 +647,9 @@ Public Class PRISAREN_MAIN
             VolSlidersStoredList = System.IO.File.ReadAllLines(VolInfoStoringDirAndFile)
             If MixerControl.mixerGetNumDevs > 0 Then
                 MixerPresent = True
-                MixerControl.SetOutVolume(MixerNumber, 4, Convert.ToInt32(VolSlidersStoredList(0)))
-                MixerControl.SetOutVolume(MixerNumber, 4104, Convert.ToInt32(VolSlidersStoredList(1)))
-                MixerControl.SetOutLineUnMute(MixerNumber, 4)
+                MixerControl.SetOutVolume(MixerNumber, MixerControl.MIXERLINE_COMPONENTTYPE_DST_SPEAKERS, Convert.ToInt32(VolSlidersStoredList(0)))
+                MixerControl.SetOutVolume(MixerNumber, MixerControl.MIXERLINE_COMPONENTTYPE_SRC_WAVEOUT, Convert.ToInt32(VolSlidersStoredList(1)))
+                MixerControl.SetOutLineUnMute(MixerNumber, MixerControl.MIXERLINE_COMPONENTTYPE_DST_SPEAKERS)
                 MixerPresent = True
                 Return True
             Else

@@ -114,8 +114,8 @@ Public Class ResponseBox
 
             Using gr As Graphics = Graphics.FromHwnd(IntPtr.Zero)
                 Trial.hdc = gr.GetHdc()
-                Trial.TrueScreenSize.Width = Trial.GetDeviceCaps(Trial.hdc, 118)
-                Trial.TrueScreenSize.Height = Trial.GetDeviceCaps(Trial.hdc, 117)
+                Trial.TrueScreenSize.Width = Trial.GetDeviceCaps(Trial.hdc, Trial.DESKTOPHORZRES)
+                Trial.TrueScreenSize.Height = Trial.GetDeviceCaps(Trial.hdc, Trial.DESKTOPVERTRES)
                 ' Ratio of TrueScreenSize to the bounds the primary screen reports, rounded to
                 ' two places. For example, 1920 over 1536 gives 1.25.
                 Trial.sclX = CSng(Math.Round(Trial.TrueScreenSize.Width / System.Windows.Forms.Screen.PrimaryScreen.Bounds.Width, 2))
