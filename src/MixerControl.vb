@@ -401,7 +401,7 @@ Public Class MixerControl
     Private hMixerHandle As Long
 #End Region
 
-    Public zzz As String = ("C:\WINDOWS\system32\sndvol32.exe")
+    Public SndVol32Path As String = ("C:\WINDOWS\system32\sndvol32.exe")
 
     Public Shared Function GetVolumeControl(ByVal hmixer As Integer, ByVal componentType As Integer, ByVal ctrlType As Integer, ByRef mxc As MIXERCONTROL, ByRef vCurrentVol As Integer) As Boolean
 
@@ -708,9 +708,9 @@ Public Class MixerControl
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         Dim vcurrentvol As Integer
         Dim hMixer As Integer
-        Dim Boolean1 As Boolean
+        Dim IsMuted As Boolean
 
-        Boolean1 = False
+        IsMuted = False
 
         rc = mixerOpen(hMixer, 0, 0, 0, MIXER_OBJECTF_MIXER)
         If rc <> MMSYSERR_NOERROR Then
@@ -721,15 +721,15 @@ Public Class MixerControl
             mixerClose(hMixer)
 
             If vcurrentvol = 1 Then
-                Boolean1 = True
+                IsMuted = True
             End If
 
             If vcurrentvol = 0 Then
-                Boolean1 = False
+                IsMuted = False
             End If
 
         End If
-        Return Boolean1
+        Return IsMuted
     End Function
 
     ''' <summary>
@@ -742,9 +742,9 @@ Public Class MixerControl
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         Dim vcurrentvol As Integer
         Dim hMixer As Integer
-        Dim Boolean1 As Boolean
+        Dim IsMuted As Boolean
 
-        Boolean1 = False
+        IsMuted = False
 
         rc = mixerOpen(hMixer, 0, 0, 0, MIXER_OBJECTF_MIXER)
         If rc <> MMSYSERR_NOERROR Then
@@ -755,15 +755,15 @@ Public Class MixerControl
             mixerClose(hMixer)
 
             If vcurrentvol = 1 Or vcurrentvol = -1 Then
-                Boolean1 = True
+                IsMuted = True
             End If
 
             If vcurrentvol = 0 Then
-                Boolean1 = False
+                IsMuted = False
             End If
 
         End If
-        Return Boolean1
+        Return IsMuted
     End Function
 
 End Class

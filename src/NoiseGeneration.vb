@@ -17,7 +17,7 @@ Public Class NoiseGeneration
     Dim NoiseDuration As Double = PRISAREN_MAIN.NoiseDuration
     Dim Bandwidth As Double = PRISAREN_MAIN.Bandwidth
     Dim CentreFDirection As Boolean = PRISAREN_MAIN.CentreFDirection
-    Dim ZZZ As Boolean = False 'Indicate, that calculation of noise is progressing
+    Dim NoiseReady As Boolean = False 'Indicate, that calculation of noise is done
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
@@ -278,7 +278,7 @@ Public Class NoiseGeneration
                 NoiseNorm(LCV) = Noise(NoiseLength - LCV + 1) / NoiseMAx
             Next LCV
         End If
-        ZZZ = True
+        NoiseReady = True
 
         Return NoiseNorm
 
@@ -396,7 +396,7 @@ Public Class NoiseGeneration
                 NoiseNorm(LCV) = Noise(NoiseLength - LCV + 1) / NoiseMAx
             Next LCV
         End If
-        ZZZ = True
+        NoiseReady = True
 
         Return NoiseNorm
 
@@ -573,7 +573,7 @@ Public Class NoiseGeneration
                 NoiseNorm(LCV) = Noise(NoiseLength - LCV + 1) / NoiseMAx
             Next LCV
         End If
-        ZZZ = True
+        NoiseReady = True
         Return NoiseNorm
 
     End Function
@@ -604,17 +604,17 @@ Public Class NoiseGeneration
 
     End Function
 
-    Function FindMax(ByVal xxx() As Double) As Double
+    Function FindMax(ByVal Values() As Double) As Double
 
         Dim maxx As Double, LCV As Long
 
         ' Scans from index 1, so index 0 is ignored and the array needs at least two elements. An
         ' all-zero input returns 0, and callers divide by that.
-        maxx = Math.Abs(xxx(1))
+        maxx = Math.Abs(Values(1))
 
-        For LCV = 1 To xxx.Length - 1
+        For LCV = 1 To Values.Length - 1
 
-            If Math.Abs(xxx(LCV)) > maxx Then maxx = Math.Abs(xxx(LCV))
+            If Math.Abs(Values(LCV)) > maxx Then maxx = Math.Abs(Values(LCV))
 
         Next LCV
 
@@ -890,19 +890,19 @@ Public Class NoiseGeneration
         ' BekNoise is used for every NoiseType, including LPNoise and TENSPLNoise.
         Noise = BekNoise(SamplingRate, LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection)
         If NoiseType = "LPNoise" Then
-            ZZZ = CreateLowPassNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
+            NoiseReady = CreateLowPassNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
         ElseIf NoiseType = "TENSPLNoise" Then
-            ZZZ = CreateTENSPLNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
-        Else : ZZZ = CreateNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
+            NoiseReady = CreateTENSPLNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
+        Else : NoiseReady = CreateNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
         End If
         NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ."
         Me.Refresh()
         ValidateChildren()
         NoiseCalculation.Refresh()
 
-        ' The text was set just above, so this test depends on ZZZ, which the info-file functions
+        ' The text was set just above, so this test depends on NoiseReady, which the info-file functions
         ' set to True when they return.
-        If NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ." And ZZZ Then
+        If NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ." And NoiseReady Then
             Me.Refresh()
             ValidateChildren()
             NoiseCalculation.Refresh()
@@ -918,12 +918,12 @@ Public Class NoiseGeneration
         Dim Noise(0 To NoiseDuration * SamplingRate) As Double
         NoiseType = "TENSPLNoise"
         Noise = BekNoise_TEN(SamplingRate, LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection)
-        ZZZ = CreateTENSPLNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
+        NoiseReady = CreateTENSPLNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
         NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ."
         Me.Refresh()
         ValidateChildren()
         NoiseCalculation.Refresh()
-        If NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ." And ZZZ Then
+        If NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ." And NoiseReady Then
             Me.Refresh()
             ValidateChildren()
             NoiseCalculation.Refresh()
@@ -938,12 +938,12 @@ Public Class NoiseGeneration
         Dim Noise(0 To NoiseDuration * SamplingRate) As Double
         NoiseType = "LPNoise"
         Noise = BekNoise_LowPass(SamplingRate, LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection)
-        ZZZ = CreateLowPassNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
+        NoiseReady = CreateLowPassNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
         NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ."
         Me.Refresh()
         ValidateChildren()
         NoiseCalculation.Refresh()
-        If NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ." And ZZZ Then
+        If NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ." And NoiseReady Then
             Me.Refresh()
             ValidateChildren()
             NoiseCalculation.Refresh()
@@ -958,12 +958,12 @@ Public Class NoiseGeneration
         Dim Noise(0 To NoiseDuration * SamplingRate) As Double
         NoiseType = "Noise"
         Noise = BekNoise(SamplingRate, LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection)
-        ZZZ = CreateNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
+        NoiseReady = CreateNoiseInfoFile(LFrequency, HFrequency, NoiseDuration, Bandwidth, CentreFDirection, NoiseType)
         NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ."
         Me.Refresh()
         ValidateChildren()
         NoiseCalculation.Refresh()
-        If NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ." And ZZZ Then
+        If NoiseCalculation.Text = " . . .  and  saving  noise  file(s).  Please  wait . . ." And NoiseReady Then
             Me.Refresh()
             ValidateChildren()
             NoiseCalculation.Refresh()
@@ -1203,7 +1203,7 @@ Public Class NoiseGeneration
         While TotalNumberOfSplicements > 0
 
             ' Each chunk is a full BekNoise_TEN run of Len/SamplingRate seconds (65536/44100 ≈
-            ' 1.49 s). Each run shows this form, drives the progress bar and sets ZZZ.
+            ' 1.49 s). Each run shows this form, drives the progress bar and sets NoiseReady.
             ShortTENNoise = BekNoise_TEN(SamplingRate, LFrequency, HFrequency, (Len / SamplingRate), Bandwidth, CentreFDirection)
             Console.WriteLine(OlFun.RMS(ShortTENNoise))
             ShortTENNoiseOut = OlFun.Hanning(SamplingRate, ShortTENNoise, 2000)

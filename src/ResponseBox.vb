@@ -27,7 +27,7 @@ Public Class ResponseBox
     Public ClickNumber As Integer = 0
     Public VolumeDirectionNumber As Integer
     Public VolumeStep As Integer = 10
-    Public NewXXX As Integer
+    Public PlotPosition As Integer
     Public Counter As Integer = 0
     Public CounterMAX As Integer = 0
     Public StopPressed As Boolean = False
@@ -59,7 +59,7 @@ Public Class ResponseBox
         'increase or decrease the volume (intensity)
         '****************************************************************
 
-        Dim MainMeaStartPosition, PauseBeetwenTwoMeasurements, VolumeLevelForSNoise, VolumeLevelForNoise2, VolumeLevelForNoise10, VolumeLevelForNoise100, MinimumOfVolume As Integer
+        Dim MainMeaStartPosition, PauseBeetwenTwoMeasurements, VolumeLevelForSNoise, VolumeLevelForNoise2, VolumeLevelForNoise10, VolumeLevelForNoise100, BytesPerFrame As Integer
         Dim First_A_L_Value, VolumeLevelForSNoise_Reversal, VolumeLevelForNoise_Reversal, VolumeLevelForNoise2_Reversal, VolumeLevelForNoise10_Reversal, VolumeLevelForNoise100_Reversal As Integer
         Dim First_A_L_Voltage_Value, Second_A_L_Voltage_Value As Integer
         Dim VolumeAddSigs As Integer
@@ -67,7 +67,7 @@ Public Class ResponseBox
         Dim MainMeasuremet As Boolean
         Dim BITQUANT As Integer
         Dim OL1 As New OlFun
-        MinimumOfVolume = 2 * PRISAREN_MAIN.SoundCardResolution / 8
+        BytesPerFrame = 2 * PRISAREN_MAIN.SoundCardResolution / 8
         ' Length of the sweep in sample positions, the span the play cursor is mapped over.
         ' For example, 44100 Hz for 10 s gives 441000 plus npts.
         Dim PositionOfLongestSignal As Integer = PRISAREN_MAIN.SamplingRate * PRISAREN_MAIN.NoiseDuration + NoiseGeneration.npts
@@ -474,12 +474,12 @@ Public Class ResponseBox
 
                         OldX = NewX
 
-                        NoiseBuffer.GetCurrentPosition(NewXXX, Y)
+                        NoiseBuffer.GetCurrentPosition(PlotPosition, Y)
                         If PRISAREN_MAIN.PlotInRealTime = True And PRISAREN_MAIN.PreviewMode = False Then
 
                             ' The plotted point uses the cursor read after the volume step,
                             ' and the new volume V turned back into dB as for LgFr_Status.
-                            Dim t As Double = Int(NewXXX / BITQUANT)
+                            Dim t As Double = Int(PlotPosition / BITQUANT)
                             Dim L As Double = (-1) * (V / (-100) + 12 - 20 * Math.Log10(PRISAREN_MAIN.MeasuredVoltage / PRISAREN_MAIN.UZero))
 
                             If PRISAREN_MAIN.CentreFDirection = True Then
@@ -771,7 +771,7 @@ Public Class ResponseBox
 
     Private Sub CanCantHear_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CanCantHear.KeyDown
         Dim X, Y As Integer
-        Dim MinimumOfVolume As Integer = 2 * PRISAREN_MAIN.SoundCardResolution / 8
+        Dim BytesPerFrame As Integer = 2 * PRISAREN_MAIN.SoundCardResolution / 8
 
         If e.KeyCode = Keys.Space Then
 
@@ -790,9 +790,9 @@ Public Class ResponseBox
                     Counter = Counter + 1
                     ReDim Preserve PRISAREN_MAIN.OutDataFFFF(Counter)
                     ReDim Preserve PRISAREN_MAIN.OutDataLLLL(Counter)
-                    ' MinimumOfVolume has the same value as BITQUANT, so positions stored here
+                    ' BytesPerFrame has the same value as BITQUANT, so positions stored here
                     ' use the same units as those stored in the sweep loop.
-                    PRISAREN_MAIN.OutDataFFFF(Counter) = Int(X / MinimumOfVolume)
+                    PRISAREN_MAIN.OutDataFFFF(Counter) = Int(X / BytesPerFrame)
                     PRISAREN_MAIN.OutDataLLLL(Counter) = V
                     VolumeDirection = "Up"
 
@@ -811,7 +811,7 @@ Public Class ResponseBox
     Private Sub CanCantHear_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles CanCantHear.KeyUp
 
         Dim X, Y As Integer
-        Dim MinimumOfVolume As Integer = 2 * PRISAREN_MAIN.SoundCardResolution / 8
+        Dim BytesPerFrame As Integer = 2 * PRISAREN_MAIN.SoundCardResolution / 8
         Dim V As Integer
 
         If e.KeyCode = Keys.Space Then
@@ -832,7 +832,7 @@ Public Class ResponseBox
                     Counter = Counter + 1
                     ReDim Preserve PRISAREN_MAIN.OutDataFFFF(Counter)
                     ReDim Preserve PRISAREN_MAIN.OutDataLLLL(Counter)
-                    PRISAREN_MAIN.OutDataFFFF(Counter) = Int(X / MinimumOfVolume)
+                    PRISAREN_MAIN.OutDataFFFF(Counter) = Int(X / BytesPerFrame)
                     PRISAREN_MAIN.OutDataLLLL(Counter) = V
                     VolumeDirection = "Down"
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The first commit's code that the measurement rests on: the transform behind every noise, the noise
+''' The code that the measurement rests on: the transform behind every noise, the noise
 ''' makers, the wave file writer and where the tone sits in its burst.
 ''' </summary>
 Public Class GenerationTests
