@@ -585,7 +585,7 @@ Public Class MixerControl
 
         ' The value is copied into the locked buffer before the API call, because the API reads it
         ' from there and not from mxcd_u.
-        CopyPtrFromStruct(CType(mxcd.paDetails, IntPtr).ToInt64, mxcd_u, Len(mxcd_u))
+        CopyPtrFromStruct(mxcd.paDetails.ToInt64, mxcd_u, Len(mxcd_u))
 
         ' Make the API call
         ret = mixerSetControlDetails( _
@@ -640,8 +640,7 @@ Public Class MixerControl
         Dim vCurrentVolume As Integer
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         mixerOpen(PRISAREN_MAIN.MixerNumber, 0, 0, 0, MIXER_OBJECTF_MIXER)
-        Dim ControlType As Integer = MIXERCONTROL_CONTROLTYPE_VOLUME
-        If GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, ControlType, mxc, vCurrentVolume) Then SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, NewVolume)
+        If GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, MIXERCONTROL_CONTROLTYPE_VOLUME, mxc, vCurrentVolume) Then SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, NewVolume)
         mixerClose(PRISAREN_MAIN.MixerNumber)
 
     End Sub
@@ -683,7 +682,6 @@ Public Class MixerControl
         Dim vCurrentVolume As Integer
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         mixerOpen(PRISAREN_MAIN.MixerNumber, 0, 0, 0, MIXER_OBJECTF_MIXER)
-        Dim ControlType As Integer = MIXERCONTROL_CONTROLTYPE_VOLUME
         If GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, MIXERCONTROL_CONTROLTYPE_MUTE, mxc, vCurrentVolume) Then SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, 1)
         mixerClose(PRISAREN_MAIN.MixerNumber)
 
@@ -693,7 +691,6 @@ Public Class MixerControl
         Dim vCurrentVolume As Integer
         Dim mxc As MIXERCONTROL = New MIXERCONTROL()
         mixerOpen(PRISAREN_MAIN.MixerNumber, 0, 0, 0, MIXER_OBJECTF_MIXER)
-        Dim ControlType As Integer = MIXERCONTROL_CONTROLTYPE_VOLUME
         If GetVolumeControl(PRISAREN_MAIN.MixerNumber, OutputLineName, MIXERCONTROL_CONTROLTYPE_MUTE, mxc, vCurrentVolume) Then SetVolumeControl(PRISAREN_MAIN.MixerNumber, mxc, 0)
         mixerClose(PRISAREN_MAIN.MixerNumber)
     End Sub

@@ -91,7 +91,7 @@ Public Class NoiseGeneration
         'Reference: The Art of Digital Audio, 3rd Edition, John Watkinson, Focal Press 1998, ISBN 0 240 51587 1, p697
         Dim Nyquist As Integer, LowCut As Double, HighCut As Double, Frequency As Integer
         Dim LowCutCycles As Integer, HighCutCycles As Integer
-        Dim Amplitudes() As Double, Wxy() As Double, VTempx() As Double, VTempy() As Double, X() As Double, Y() As Double, Y0() As Double
+        Dim Amplitudes() As Double, Wxy() As Double, VTempx() As Double, VTempy() As Double, X() As Double, Y() As Double
         ' Frequency = 2^(exponent\2), with integer division. For 4096 samples the exponent is 12 and
         ' Frequency is 64; an odd exponent such as 11 (2048 samples) gives 2^5 = 32, so 2*Frequency
         ' stays a power of two as fft requires.
@@ -128,9 +128,7 @@ Public Class NoiseGeneration
         Next
         ' Returns the 0..4*Frequency interleaved array (257 values for Frequency = 64), not
         ' NumberOfOutputSamples values.
-        Y0 = fft(VTempOmega, 2 * Frequency, -1)
-
-        BON = Y0 'Return Y0
+        BON = fft(VTempOmega, 2 * Frequency, -1)
     End Function
     Public Function Log2(ByVal x As Double) As Double
         ' Math.Log gives NaN for negative x and -Infinity for 0, and both pass through.

@@ -613,7 +613,7 @@ Public Class PRISAREN_MAIN
             ElseIf OSName = "WINXP" Or OSName = "WIN2000" Then
                 MsgBox("There are " + (SoundCardCollection.Count - 1).ToString + " sound cards in the system" + vbCrLf + "The " + SoundCardCollection(1).Description + " will be used")
                 SoundCardName = SoundCardCollection(1).Description
-                SoundCardSecretCode = CType(SoundCardCollection(1).DriverGuid, Guid).ToString
+                SoundCardSecretCode = SoundCardCollection(1).DriverGuid.ToString
                 Return True
             End If
         ElseIf SoundCardCollection.Count = 1 Then
@@ -621,7 +621,7 @@ Public Class PRISAREN_MAIN
             Return False
         ElseIf SoundCardCollection.Count = 2 Then
             SoundCardName = SoundCardCollection(1).Description
-            SoundCardSecretCode = CType(SoundCardCollection(1).DriverGuid, Guid).ToString
+            SoundCardSecretCode = SoundCardCollection(1).DriverGuid.ToString
             Return True
         Else
             Return False

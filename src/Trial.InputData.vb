@@ -44,9 +44,9 @@ Partial Public Class Trial
             My.Forms.PRISAREN_MAIN.Voltage = Convert.ToDouble(My.Forms.PRISAREN_MAIN.Voltage)
             PRISAREN_MAIN.MeasuredVoltage = Convert.ToDouble(PRISAREN_MAIN.MeasuredVoltage)
             My.Forms.PRISAREN_MAIN.SamplingRate = CInt(Convert.ToDouble(My.Forms.PRISAREN_MAIN.SamplingRate))
-            My.Forms.PRISAREN_MAIN.Subject = Convert.ToString(SubjectTextBox.Text)
+            My.Forms.PRISAREN_MAIN.Subject = SubjectTextBox.Text
             ' The ear is stored upper-case, so "l" becomes "L".
-            PRISAREN_MAIN.Ear = CStr(EarTextBox.Text.ToUpper)
+            PRISAREN_MAIN.Ear = EarTextBox.Text.ToUpper
             My.Forms.PRISAREN_MAIN.SignalFrequency = Convert.ToDouble(SignalFrequencyTextBox.Text)
             My.Forms.PRISAREN_MAIN.SignalDuration = Convert.ToDouble(SignalDurationTextBox.Text)
             My.Forms.PRISAREN_MAIN.isi = Convert.ToDouble(ISITextBox.Text)
@@ -160,8 +160,8 @@ Partial Public Class Trial
             InputDataFormated(2) = CStr(My.Forms.PRISAREN_MAIN.Voltage)
             InputDataFormated(3) = CStr(My.Forms.PRISAREN_MAIN.SamplingRate)
             InputDataFormated(4) = CStr(PRISAREN_MAIN.MeasuredVoltage)
-            InputDataFormated(5) = CStr(My.Forms.PRISAREN_MAIN.Subject)
-            InputDataFormated(6) = CStr(PRISAREN_MAIN.Ear)
+            InputDataFormated(5) = My.Forms.PRISAREN_MAIN.Subject
+            InputDataFormated(6) = PRISAREN_MAIN.Ear
 
             InputDataFormated(7) = CStr(My.Forms.PRISAREN_MAIN.SignalFrequency)
             InputDataFormated(8) = CStr(My.Forms.PRISAREN_MAIN.SignalDuration)
@@ -344,7 +344,6 @@ Partial Public Class Trial
                 ' frequency.
                 PRISAREN_MAIN.TENSPLLevel = CDbl(InputDataFormated(21))
                 TENLevelTextBox.Text = InputDataFormated(21)
-                Dim ERBperc As String = InputDataFormated(22)
             End If
         End If
         ' Without extra noise the placeholder cut-off and level are stored but the low-pass

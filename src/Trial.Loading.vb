@@ -94,7 +94,7 @@ Partial Public Class Trial
                 End If
             Finally
                 If Not bok Is Nothing Then
-                    DirectCast(bok, System.IDisposable).Dispose()
+                    bok.Dispose()
                 End If
             End Try
 

@@ -57,7 +57,7 @@ Public Class Win7Mixer
 			If devices(i).State = EDeviceState.DEVICE_STATE_ACTIVE Then
 
 				MixerLines(Count).LineIndex = i
-				MixerLines(Count).LineName = Convert.ToString(devices(i).FriendlyName)
+				MixerLines(Count).LineName = devices(i).FriendlyName
 				s = s & MixerLines(Count).LineName & "    " & CStr(MixerLines(Count).LineIndex) & vbCrLf
 				Count = Count + 1
 			End If
@@ -199,7 +199,7 @@ Public Class Win7Mixer
 		Dim i As Integer
 		For i = 0 To devices.Count - 1
 
-			s = s & CStr(devices(i).State) & "   " & Convert.ToString(devices(i).FriendlyName) & "    " & CStr(i) & vbCrLf
+			s = s & CStr(devices(i).State) & "   " & devices(i).FriendlyName & "    " & CStr(i) & vbCrLf
 
 		Next i
 
